@@ -1,0 +1,4 @@
+Public Class clsCURRENT
+    Public Shared LOG_ERRORS_ONLY As Boolean = True
+    Public Shared USER_LANGUAGE As String = "de-DE"
+End Class
