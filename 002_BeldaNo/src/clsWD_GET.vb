@@ -185,7 +185,7 @@ Public Class clsWD_GET
 
                         Dim wd_domain = dt.Rows(0)("AD_DOMAIN")
                         Dim wd_user = dt.Rows(0)("AD_USER")
-                        Dim pwdec As New clsEncryption("YOUR_CODEWORD_HERE")
+                        Dim pwdec As New clsEncryption("<ENCRYPTION_KEY>")
                         Try
                             password = pwdec.DecryptData(dt.Rows(0)("AD_USER_PW"))
                         Catch ex As Exception
@@ -364,6 +364,9 @@ Public Class clsWD_GET
                 aliasname = wdfLocation.Substring(wdfLocation.LastIndexOf("\") + 1)
                 aliaspath = wdfLocation.Substring(0, wdfLocation.Length - aliasname.Length)
 
+                ' The searches log in through the connection and on the server of the session's login.
+                oConnect = MY_WDCONNECT
+                WD_SERVER = clsWindream.WD_SERVER
                 'Get search strings from search object
                 oController = New WMOSRCHLib.WMOSearchController
                 oController.CheckSearchProfile(wdfLocation.ToLower)

@@ -569,9 +569,8 @@ Public Class clsWD_SET
 
       If Not clsCURRENT.LOG_ERRORS_ONLY Then clsLogger.Add(" >> Datei kopieren von " & filenameQuelle & " nach " & filePath & ".")
       Dim guid As New System.Guid("A80DEA54-B6BA-11D3-B3AC-00104B066E1A")
-      ' The object is created from its class ID and cast to WMOTOOLLib.WMFileIO. If the cast
-      ' fails, the outer Catch returns False.
-      oFile = CType(Activator.CreateInstance(Runtime.InteropServices.Marshal.GetTypeFromCLSID(guid)), WMOTOOLLib.WMFileIO)
+      ' The object is created from its ProgID. If that fails, the outer Catch returns False.
+      oFile = CreateObject("WMOTool.WMFileIO")
       If Not clsCURRENT.LOG_ERRORS_ONLY Then clsLogger.Add(" >> filenamewindream => " & filePath)
       If Not clsCURRENT.LOG_ERRORS_ONLY Then clsLogger.Add(" >> Try to access file and lock it...")
 

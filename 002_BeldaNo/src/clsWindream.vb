@@ -165,6 +165,8 @@ Public Class clsWindream
             If oSession.aLoggedin = True Then
                 MY_WDSESSION = oSessionuserid
                 SESSION_CREATED = True
+                MY_WDCONNECT = oConnect
+                WD_SERVER = oUserIdentity.aServerName
                 ' Only this login sets ADMIN_SESSION; the other logins leave it as it was.
                 ADMIN_SESSION = True
                 Try
@@ -224,6 +226,8 @@ Public Class clsWindream
             If oSession.aLoggedin = True Then
                 MY_WDSESSION = oSessionuserid
                 SESSION_CREATED = True
+                MY_WDCONNECT = oConnect
+                WD_SERVER = oUserIdentity.aServerName
 
 
                 Try
@@ -281,6 +285,8 @@ Public Class clsWindream
                 If tLoggedIn Then
                     MY_WDSESSION = windreamSession
                     SESSION_CREATED = True
+                    MY_WDCONNECT = windreamConnect
+                    WD_SERVER = tServerName
 
                     Try
                         MY_WDSESSION.SwitchEvents(WINDREAMLib.WMCOMEvent.wmEventWMObject, False)
@@ -316,7 +322,7 @@ Public Class clsWindream
     ''' 4096 plus a base type, e.g. 4098 = 4096 + Integer (2); unknown codes return the string
     ''' unchanged.
     ''' </summary>
-    Public Shared Function Convert_VectorType(vType, value As String)
+    Public Shared Function Convert_VectorType(vType As Object, value As String)
         Dim retval As String
         Select Case vType
             Case 36865
@@ -354,7 +360,7 @@ Public Class clsWindream
     ''' the combined array, converted by vType. Existing values come first, then new ones in their
     ''' given order; Nothing entries are skipped.
     ''' </summary>
-    Shared Function Return_VektorArray(oDocument As WINDREAMLib.WMObject, vktIndexName As String, arr_Indexwerte, vType) As Object
+    Shared Function Return_VektorArray(oDocument As WINDREAMLib.WMObject, vktIndexName As String, arr_Indexwerte As Object, vType As Object) As Object
         Try
 
             Dim icounter As Integer
