@@ -30,7 +30,7 @@ Public Class clsSearch
 
 
             If Not File.Exists(BaseSearch) Then
-                Lib_DD_Standards.Logging.ClassLogger.Add("Die Windream-Suche existiert nicht oder ist nicht zugreifbar!", True)
+                ClassLogger.Add("Die Windream-Suche existiert nicht oder ist nicht zugreifbar!", True)
                 MsgBox("Die Windream-Suche existiert nicht oder ist nicht zugreifbar!", vbCritical)
                 Return Nothing
             End If
@@ -53,15 +53,15 @@ Public Class clsSearch
             ' is used.
             If WD_UNICODE = True Then
                 encoding_mine = System.Text.Encoding.GetEncoding(1252)
-                If LogErrorsOnly = False Then Lib_DD_Standards.Logging.ClassLogger.Add(" ...Unicode is used (Encoding.GetEncoding(1252))")
+                If LogErrorsOnly = False Then ClassLogger.Add(" ...Unicode is used (Encoding.GetEncoding(1252))")
             Else
-                If LogErrorsOnly = False Then Lib_DD_Standards.Logging.ClassLogger.Add(" ...UTF8 (Encoding.GetEncoding(65001))")
+                If LogErrorsOnly = False Then ClassLogger.Add(" ...UTF8 (Encoding.GetEncoding(65001))")
                 encoding_mine = System.Text.Encoding.GetEncoding(65001)
             End If
 
-            If LogErrorsOnly = False Then Lib_DD_Standards.Logging.ClassLogger.Add(" ...ReadAlltext: " & BaseSearch)
+            If LogErrorsOnly = False Then ClassLogger.Add(" ...ReadAlltext: " & BaseSearch)
             fileContents = My.Computer.FileSystem.ReadAllText(BaseSearch, encoding_mine)
-            If LogErrorsOnly = False Then Lib_DD_Standards.Logging.ClassLogger.Add(" ...fileContents geladen")
+            If LogErrorsOnly = False Then ClassLogger.Add(" ...fileContents geladen")
             ' This runs before the placeholders are filled, so an "Í" inside CURR_MATCH_RESULT is
             ' kept.
             fileContents = fileContents.Replace("Í", "Ö")
@@ -78,7 +78,7 @@ Public Class clsSearch
                 tempSearchFullName = destination & tempfilename & m_extension
                 Try
                     My.Computer.FileSystem.WriteAllText(tempSearchFullName, fileContents, False, encoding_mine)
-                    If LogErrorsOnly = False Then Lib_DD_Standards.Logging.ClassLogger.Add(" ...wrote Text to windream_temp_search: " & tempSearchFullName)
+                    If LogErrorsOnly = False Then ClassLogger.Add(" ...wrote Text to windream_temp_search: " & tempSearchFullName)
 
                     Dim sr As New IO.StreamReader(tempSearchFullName, encoding_mine)
                     Dim xtr As New Xml.XmlTextReader(sr)
@@ -90,11 +90,11 @@ Public Class clsSearch
                     ' This overwrites the text written above. XmlDocument.Save picks the encoding
                     ' named in the XML declaration, or UTF-8 if there is none.
                     xml_Temp_Search.Save(tempSearchFullName)
-                    If LogErrorsOnly = False Then Lib_DD_Standards.Logging.ClassLogger.Add(" ...Xml Generiert: " & tempSearchFullName)
+                    If LogErrorsOnly = False Then ClassLogger.Add(" ...Xml Generiert: " & tempSearchFullName)
                 Catch ex As Exception
                     ' A failure here is only reported; the path is still recorded and opened
                     ' below.
-                    Lib_DD_Standards.Logging.ClassLogger.Add("TempFile could not be created: " & ex.Message, True)
+                    ClassLogger.Add("TempFile could not be created: " & ex.Message, True)
                     MsgBox(ex.Message, vbCritical, "Unerwarteter Fehler in Write XmlSearch:")
                 End Try
 
@@ -122,15 +122,15 @@ Public Class clsSearch
                     GetWindowRect(X.MainWindowHandle, mybounds)
 
                     If LogErrorsOnly = False Then
-                        Lib_DD_Standards.Logging.ClassLogger.Add(" ...Top-Position: " & mybounds.Top.ToString)
-                        Lib_DD_Standards.Logging.ClassLogger.Add(" ...Left-Position: " & mybounds.Left.ToString)
-                        Lib_DD_Standards.Logging.ClassLogger.Add(" ...Right-Position: " & mybounds.Right.ToString)
-                        Lib_DD_Standards.Logging.ClassLogger.Add(" ...Bottom-Position: " & mybounds.Bottom.ToString)
+                        ClassLogger.Add(" ...Top-Position: " & mybounds.Top.ToString)
+                        ClassLogger.Add(" ...Left-Position: " & mybounds.Left.ToString)
+                        ClassLogger.Add(" ...Right-Position: " & mybounds.Right.ToString)
+                        ClassLogger.Add(" ...Bottom-Position: " & mybounds.Bottom.ToString)
                     End If
 
                 Catch ex As Exception
                     MsgBox(ex.Message, vbCritical, "Unexpected error in Ausführen der windream-Suche:")
-                    Lib_DD_Standards.Logging.ClassLogger.Add("Unexpected error while executing search: " & ex.Message, True)
+                    ClassLogger.Add("Unexpected error while executing search: " & ex.Message, True)
                     Return "Unexpected error while executing search"
                 End Try
 
@@ -162,19 +162,19 @@ Public Class clsSearch
                         End If
                     Next
                 Catch ex As Exception
-                    Lib_DD_Standards.Logging.ClassLogger.Add("Unexpected error while Setting foreground: " & ex.Message, True)
+                    ClassLogger.Add("Unexpected error while Setting foreground: " & ex.Message, True)
                 End Try
 
                 Return ""
 
             Catch ex As Exception
-                Lib_DD_Standards.Logging.ClassLogger.Add("Unexpected error in Create Search: " & ex.Message, True)
+                ClassLogger.Add("Unexpected error in Create Search: " & ex.Message, True)
                 MsgBox("Error in Create Search:" & vbCrLf & ex.Message, vbCritical)
                 Return "Unexpected error in Create Search"
             End Try
 
         Catch ex As Exception
-            Lib_DD_Standards.Logging.ClassLogger.Add("Unexpected error in RUN_WD_SEARCH: " & ex.Message, True)
+            ClassLogger.Add("Unexpected error in RUN_WD_SEARCH: " & ex.Message, True)
             MsgBox("Error in RUN_WD_SEARCH:" & vbCrLf & ex.Message, vbCritical)
             Return "Unerwarteter Unexpected error in RUN_WD_SEARCH"
         End Try

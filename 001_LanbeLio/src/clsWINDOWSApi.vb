@@ -52,7 +52,7 @@ Public Class clsWINDOWSApi
 
             Dim apiWindow As New clsWindowApi
             For Each w In apiWindow.GetTopLevelWindows()
-                If LogErrorsOnly = False Then Lib_DD_Standards.Logging.ClassLogger.Add(" ... top-window Name: " & w.MainWindowTitle)
+                If LogErrorsOnly = False Then ClassLogger.Add(" ... top-window Name: " & w.MainWindowTitle)
                 If w.MainWindowTitle.Contains(windowname) Or w.MainWindowTitle.ToLower = windowname.ToLower Then
                     Console.WriteLine(w.MainWindowTitle)
                     Return False
@@ -61,7 +61,7 @@ Public Class clsWINDOWSApi
 
         Catch ex As Exception
             MsgBox("Error in IsRelevantWindowt:" & vbCrLf & ex.Message, vbCritical)
-            Lib_DD_Standards.Logging.ClassLogger.Add(">> Error in IsRelevantWindow:" & ex.Message)
+            ClassLogger.Add(">> Error in IsRelevantWindow:" & ex.Message)
             Return False
         End Try
     End Function

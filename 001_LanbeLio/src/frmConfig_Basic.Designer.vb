@@ -217,6 +217,7 @@ Partial Class frmConfig_Basic
         'chkWDMaximized
         '
         Me.chkWDMaximized.AutoSize = True
+        Me.chkWDMaximized.DataBindings.Add(New System.Windows.Forms.Binding("Checked", Global.LanbeLio.My.MySettings.Default, "WDSearch_maximized", True, System.Windows.Forms.DataSourceUpdateMode.OnPropertyChanged))
         Me.chkWDMaximized.ImeMode = System.Windows.Forms.ImeMode.NoControl
         Me.chkWDMaximized.Location = New System.Drawing.Point(8, 40)
         Me.chkWDMaximized.Name = "chkWDMaximized"

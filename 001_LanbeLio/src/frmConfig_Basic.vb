@@ -32,7 +32,7 @@ Public Class frmConfig_Basic
                 If Not chkbxUserAut.Checked Then
                     ' The stored string carries the encrypted password instead of the plain one,
                     ' while MyConnectionString in memory keeps the plain text.
-                    Dim oEnc As New clsEncryption("ENCRYPTION_KEY_PLACEHOLDER")
+                    Dim oEnc As New clsEncryption("<ENCRYPTION_KEY>")
                     Dim sEncryptString As String = oEnc.EncryptData(txtPasswort.Text)
                     Dim sDecryptString As String = sEncryptString
                     newConnectionString = "Server=" & txtServer.Text & ";Database=" & cmbDatenbank.Text & ";User Id=" & txtUser.Text & ";Password=" & sDecryptString & ";"

@@ -20,6 +20,8 @@ Public Class frmMain
     Private Sub _Watcher_Changed(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles _Watcher.Changed
 
         If MONITORING_ACTIVE = False Then Exit Sub
+        ' The program in front is the one the text was copied in.
+        clsWINDOWSApi.Get_ForegroundWindow_Info()
 
         Dim DataObjekt As IDataObject = Clipboard.GetDataObject
         Dim MATCHING_FOUND As Boolean = False
