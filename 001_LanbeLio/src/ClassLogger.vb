@@ -31,7 +31,7 @@ Public Class ClassLogger
         End If
 
         'Logdateinamen festlegen
-        Dim dateiname As String = DateiSpeicherort & "\" & DateiPrefix & Date.Now.ToString("yyyy_MM_dd") & ".txt"
+        Dim dateiname As String = Path.Combine(DateiSpeicherort, DateiPrefix & Date.Now.ToString("yyyy_MM_dd") & ".txt")
         Dim dateiInfo As FileInfo
         Dim index As Integer = 1
 
@@ -42,7 +42,7 @@ Public Class ClassLogger
                 ' Rebuilding from the directory makes each new index replace the old suffix
                 ' instead of adding to it.
                 dateiname = Path.GetDirectoryName(dateiname)
-                dateiname = dateiname & "\" & DateiPrefix & Date.Now.ToString("yyyy_MM_dd") & "(" & index.ToString & ").txt"
+                dateiname = Path.Combine(dateiname, DateiPrefix & Date.Now.ToString("yyyy_MM_dd") & "(" & index.ToString & ").txt")
                 index = index + 1
             Else
                 Exit While
@@ -60,7 +60,7 @@ Public Class ClassLogger
     End Sub
 
     Public Shared Sub SetSpeicherort(ByVal speicherort As String)
-        Dim folder As String = Application.UserAppDataPath & "\Log"
+        Dim folder As String = Path.Combine(Application.UserAppDataPath, "Log")
         ' An empty location means the Log subfolder of user app data, created if missing. A given
         ' path is used as it is and is not created.
         If speicherort = "" Then

@@ -54,9 +54,10 @@ Public Class frmConfig_Basic
         End Try
     End Sub
     ''' <summary>
-    ''' Each click reconnects with whatever server and login fields hold at that moment.
+    ''' Each click reconnects with whatever server and login fields hold at that moment. Mono raises
+    ''' only Click for a combo box, Windows MouseClick.
     ''' </summary>
-    Private Sub cmbDatenbank_MouseClick(sender As Object, e As MouseEventArgs) Handles cmbDatenbank.MouseClick
+    Private Sub cmbDatenbank_MouseClick(sender As Object, e As EventArgs) Handles cmbDatenbank.MouseClick, cmbDatenbank.Click
         Load_Databases()
     End Sub
     Public Sub Load_Databases()
