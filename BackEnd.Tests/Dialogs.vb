@@ -1,0 +1,43 @@
+Imports System.Windows.Forms
+
+''' <summary>Test helper: answers the message boxes the program shows, and keeps their texts.</summary>
+Module Dialogs
+    Public ReadOnly Shown As New List(Of String)
+    Public Answer As String = "Yes"
+    Private _watcher As Threading.Thread
+
+    Public Sub Watch()
+        Shown.Clear()
+        If _watcher IsNot Nothing Then Return
+        _watcher = New Threading.Thread(AddressOf Loop_) With {.IsBackground = True}
+        _watcher.Start()
+    End Sub
+
+    Private Sub Loop_()
+        Do
+            Threading.Thread.Sleep(100)
+            Try
+                For Each box In Application.OpenForms.Cast(Of Form).Where(Function(f) f.GetType.Name = "MessageBoxForm" AndAlso f.Visible).ToList()
+                    box.Invoke(Sub() Close(box))
+                Next
+            Catch ex As InvalidOperationException
+            End Try
+        Loop
+    End Sub
+
+    Private Sub Close(box As Form)
+        Dim text = box.GetType.GetField("msgbox_text", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance)?.GetValue(box)
+        SyncLock Shown
+            Shown.Add(box.Text & ": " & CStr(text))
+        End SyncLock
+        Dim buttons = box.Controls.OfType(Of Button)().ToList()
+        Dim wanted = If(buttons.FirstOrDefault(Function(b) b.Text.Replace("&", "") = Answer), buttons.FirstOrDefault())
+        If wanted IsNot Nothing Then wanted.PerformClick() Else box.Close()
+    End Sub
+
+    Public Function Texts() As String
+        SyncLock Shown
+            Return String.Join(vbLf, Shown)
+        End SyncLock
+    End Function
+End Module
