@@ -1,9 +1,10 @@
 /* Stand-in for the Windows library user32.dll (not to be had here): the window calls that the
  * program makes, answered from the X server named by DISPLAY. A window handle is an X window id.
  * Mono loads this library as libuser32.so for "user32.dll" (beside the exe or on LD_LIBRARY_PATH).
- * Build: gcc -shared -fPIC -o libuser32.so user32.c -lX11 */
+ * Build: gcc -shared -fPIC -o libuser32.so user32.c -lX11 -lXRes */
 #include <X11/Xlib.h>
 #include <X11/Xatom.h>
+#include <X11/extensions/XRes.h>
 #include <stdint.h>
 #include <string.h>
 #include <stdlib.h>
@@ -65,6 +66,17 @@ uint32_t GetWindowThreadProcessId(void *handle, uint32_t *processId) {
     unsigned char *data; unsigned long n;
     if (w && property(d, w, "_NET_WM_PID", XA_CARDINAL, &data, &n)) pid = (uint32_t)*(unsigned long *)data;
     if (w && data) XFree(data);
+    if (!pid && d) {
+        /* A window without _NET_WM_PID: the X server knows the process of the client that made it. */
+        Window client = holder(d, window_of(handle), "WM_NAME"); /* not the frame of a window manager */
+        XResClientIdSpec spec = { client ? client : window_of(handle), XRES_CLIENT_ID_PID_MASK };
+        long count = 0; XResClientIdValue *ids = NULL;
+        if (XResQueryClientIds(d, 1, &spec, &count, &ids) == Success) {
+            for (long i = 0; i < count; i++)
+                if (XResGetClientIdType(&ids[i]) == XRES_CLIENT_ID_PID && XResGetClientPid(&ids[i]) > 0) pid = (uint32_t)XResGetClientPid(&ids[i]);
+            XResClientIdsDestroy(count, ids);
+        }
+    }
     if (processId) *processId = pid;
     return pid;
 }
