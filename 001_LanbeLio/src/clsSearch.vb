@@ -106,6 +106,11 @@ Public Class clsSearch
                     ' The file itself is started, so the shell opens it with the program
                     ' associated with its extension.
                     X.StartInfo.FileName = tempSearchFullName
+                    ' Mono cannot open a file by its kind; on Linux xdg-open does.
+                    If Environment.OSVersion.Platform = PlatformID.Unix Then
+                        X.StartInfo.FileName = "xdg-open"
+                        X.StartInfo.Arguments = Chr(34) & tempSearchFullName & Chr(34)
+                    End If
 
                     If My.Settings.WDSearch_maximized = True Then
                         X.StartInfo.WindowStyle = ProcessWindowStyle.Maximized

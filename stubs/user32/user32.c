@@ -11,9 +11,12 @@
 
 typedef struct { int32_t left, top, right, bottom; } RECT;
 
+/* A call on a window that is gone fails as on Windows instead of ending the program. */
+static int ignore(Display *d, XErrorEvent *e) { (void)d; (void)e; return 0; }
+
 static Display *display(void) {
     static Display *d = NULL;
-    if (!d) d = XOpenDisplay(NULL);
+    if (!d && (d = XOpenDisplay(NULL))) XSetErrorHandler(ignore);
     return d;
 }
 
