@@ -45,6 +45,14 @@ Public Class MyDataset
                 Return Columns("ADDED_WHO")
             End Get
         End Property
+
+        ''' <summary>A row edited without any of its values changing stays unchanged, as on .NET
+        ''' (Mono marks every edited row as modified).</summary>
+        Protected Overrides Sub OnRowChanged(e As DataRowChangeEventArgs)
+            MyBase.OnRowChanged(e)
+            If e.Action = DataRowAction.Change AndAlso e.Row.RowState = DataRowState.Modified AndAlso
+                Columns.Cast(Of DataColumn).All(Function(c) Equals(e.Row(c, DataRowVersion.Original), e.Row(c))) Then e.Row.AcceptChanges()
+        End Sub
     End Class
 
     Public Class TBWH_UserDataTable
@@ -152,11 +160,12 @@ Namespace MyDatasetTableAdapters
         Public Function Update(table As MyDataset.TBCBS_PROFILESDataTable) As Integer
             Dim adapter As New SqlDataAdapter
             Dim values As String() = {"NAME", "COMMENT", "WD_SEARCH", "REGEX_EXPRESSION"}
-            adapter.InsertCommand = Command("INSERT INTO TBCBS_PROFILES (NAME, COMMENT, WD_SEARCH, REGEX_EXPRESSION, ADDED_WHO) VALUES (@NAME, @COMMENT, @WD_SEARCH, @REGEX_EXPRESSION, @ADDED_WHO); " &
-                                            "SELECT * FROM TBCBS_PROFILES WHERE GUID = SCOPE_IDENTITY()", values.Concat({"ADDED_WHO"}))
+            adapter.InsertCommand = Command("INSERT INTO TBCBS_PROFILES (NAME, COMMENT, WD_SEARCH, REGEX_EXPRESSION, ADDED_WHO, CHANGED_WHO) VALUES (@NAME, @COMMENT, @WD_SEARCH, @REGEX_EXPRESSION, @ADDED_WHO, @CHANGED_WHO); " &
+                                            "SELECT * FROM TBCBS_PROFILES WHERE GUID = SCOPE_IDENTITY()", values.Concat({"ADDED_WHO", "CHANGED_WHO"}))
             adapter.UpdateCommand = Command("UPDATE TBCBS_PROFILES SET NAME = @NAME, COMMENT = @COMMENT, WD_SEARCH = @WD_SEARCH, REGEX_EXPRESSION = @REGEX_EXPRESSION, " &
                                             "CHANGED_WHO = @CHANGED_WHO, CHANGED_WHEN = GETDATE() WHERE GUID = @GUID; SELECT * FROM TBCBS_PROFILES WHERE GUID = @GUID", values.Concat({"CHANGED_WHO", "GUID"}))
             adapter.DeleteCommand = Command("DELETE FROM TBCBS_PROFILES WHERE GUID = @GUID", {"GUID"})
+            adapter.UpdateCommand.Parameters("@GUID").SourceVersion = DataRowVersion.Original
             adapter.DeleteCommand.Parameters("@GUID").SourceVersion = DataRowVersion.Original
             Return adapter.Update(table)
         End Function

@@ -332,7 +332,7 @@ Partial Class frmAdministration
         Me.TBCBS_PROFILESBindingNavigator.AddNewItem = Me.BindingNavigatorAddNewItem
         Me.TBCBS_PROFILESBindingNavigator.BindingSource = Me.TBCBS_PROFILESBindingSource
         Me.TBCBS_PROFILESBindingNavigator.CountItem = Me.BindingNavigatorCountItem
-        Me.TBCBS_PROFILESBindingNavigator.DeleteItem = Nothing
+        Me.TBCBS_PROFILESBindingNavigator.DeleteItem = Me.BindingNavigatorDeleteItem
         Me.TBCBS_PROFILESBindingNavigator.Dock = System.Windows.Forms.DockStyle.None
         Me.TBCBS_PROFILESBindingNavigator.Items.AddRange(New System.Windows.Forms.ToolStripItem() {Me.BindingNavigatorMoveFirstItem, Me.BindingNavigatorMovePreviousItem, Me.BindingNavigatorSeparator, Me.BindingNavigatorPositionItem, Me.BindingNavigatorCountItem, Me.BindingNavigatorSeparator1, Me.BindingNavigatorMoveNextItem, Me.BindingNavigatorMoveLastItem, Me.BindingNavigatorSeparator2, Me.BindingNavigatorAddNewItem, Me.BindingNavigatorDeleteItem, Me.TBCBS_PROFILESBindingNavigatorSaveItem})
         Me.TBCBS_PROFILESBindingNavigator.Location = New System.Drawing.Point(177, 20)
@@ -451,7 +451,7 @@ Partial Class frmAdministration
         '
         'NAMETextBox
         '
-        Me.NAMETextBox.DataBindings.Add(New System.Windows.Forms.Binding("Text", Me.TBCBS_PROFILESBindingSource, "NAME", True))
+        Me.NAMETextBox.DataBindings.Add(New System.Windows.Forms.Binding("Text", Me.TBCBS_PROFILESBindingSource, "NAME", True, System.Windows.Forms.DataSourceUpdateMode.OnPropertyChanged))
         Me.NAMETextBox.Font = New System.Drawing.Font("Tahoma", 8.25!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
         Me.NAMETextBox.Location = New System.Drawing.Point(230, 64)
         Me.NAMETextBox.Name = "NAMETextBox"
@@ -460,7 +460,7 @@ Partial Class frmAdministration
         '
         'COMMENTTextBox
         '
-        Me.COMMENTTextBox.DataBindings.Add(New System.Windows.Forms.Binding("Text", Me.TBCBS_PROFILESBindingSource, "COMMENT", True))
+        Me.COMMENTTextBox.DataBindings.Add(New System.Windows.Forms.Binding("Text", Me.TBCBS_PROFILESBindingSource, "COMMENT", True, System.Windows.Forms.DataSourceUpdateMode.OnPropertyChanged))
         Me.COMMENTTextBox.Font = New System.Drawing.Font("Tahoma", 8.25!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
         Me.COMMENTTextBox.Location = New System.Drawing.Point(177, 104)
         Me.COMMENTTextBox.Name = "COMMENTTextBox"
@@ -469,7 +469,7 @@ Partial Class frmAdministration
         '
         'WD_SEARCHTextBox
         '
-        Me.WD_SEARCHTextBox.DataBindings.Add(New System.Windows.Forms.Binding("Text", Me.TBCBS_PROFILESBindingSource, "WD_SEARCH", True))
+        Me.WD_SEARCHTextBox.DataBindings.Add(New System.Windows.Forms.Binding("Text", Me.TBCBS_PROFILESBindingSource, "WD_SEARCH", True, System.Windows.Forms.DataSourceUpdateMode.OnPropertyChanged))
         Me.WD_SEARCHTextBox.Font = New System.Drawing.Font("Tahoma", 8.25!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
         Me.WD_SEARCHTextBox.Location = New System.Drawing.Point(177, 144)
         Me.WD_SEARCHTextBox.Name = "WD_SEARCHTextBox"
@@ -478,7 +478,7 @@ Partial Class frmAdministration
         '
         'REGEX_EXPRESSIONTextBox
         '
-        Me.REGEX_EXPRESSIONTextBox.DataBindings.Add(New System.Windows.Forms.Binding("Text", Me.TBCBS_PROFILESBindingSource, "REGEX_EXPRESSION", True))
+        Me.REGEX_EXPRESSIONTextBox.DataBindings.Add(New System.Windows.Forms.Binding("Text", Me.TBCBS_PROFILESBindingSource, "REGEX_EXPRESSION", True, System.Windows.Forms.DataSourceUpdateMode.OnPropertyChanged))
         Me.REGEX_EXPRESSIONTextBox.Font = New System.Drawing.Font("Tahoma", 8.25!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
         Me.REGEX_EXPRESSIONTextBox.Location = New System.Drawing.Point(177, 184)
         Me.REGEX_EXPRESSIONTextBox.Name = "REGEX_EXPRESSIONTextBox"
@@ -507,7 +507,7 @@ Partial Class frmAdministration
         '
         'CHANGED_WHOTextBox
         '
-        Me.CHANGED_WHOTextBox.DataBindings.Add(New System.Windows.Forms.Binding("Text", Me.TBCBS_PROFILESBindingSource, "CHANGED_WHO", True))
+        Me.CHANGED_WHOTextBox.DataBindings.Add(New System.Windows.Forms.Binding("Text", Me.TBCBS_PROFILESBindingSource, "CHANGED_WHO", True, System.Windows.Forms.DataSourceUpdateMode.OnPropertyChanged))
         Me.CHANGED_WHOTextBox.Font = New System.Drawing.Font("Tahoma", 8.25!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
         Me.CHANGED_WHOTextBox.Location = New System.Drawing.Point(177, 264)
         Me.CHANGED_WHOTextBox.Name = "CHANGED_WHOTextBox"

@@ -7,6 +7,8 @@ Imports System.Text.RegularExpressions
 Imports Mono.Data.Sqlite
 
 Public Class QueryResult
+    ''' <summary>Rows changed by the statements of the batch before this result set.</summary>
+    Public AffectedBefore As Integer
     Public Columns As New List(Of String)
     Public Rows As New List(Of Object())
 End Class
@@ -42,7 +44,7 @@ Public Class SqlBridge
         Return Regex.Replace(sql, "\bSCOPE_IDENTITY\s*\(\s*\)|@@IDENTITY\b", "last_insert_rowid()", RegexOptions.IgnoreCase)
     End Function
 
-    ''' <summary>Runs a batch; returns its result sets and the number of rows it changed.</summary>
+    ''' <summary>Runs a batch; returns its result sets and the number of rows changed after the last one.</summary>
     Public Function Execute(connection As SqliteConnection, sql As String, parameters As IEnumerable(Of KeyValuePair(Of String, Object)), ByRef rowsAffected As Integer) As List(Of QueryResult)
         Dim results As New List(Of QueryResult)
         Using command As SqliteCommand = connection.CreateCommand()
@@ -51,9 +53,11 @@ Public Class SqlBridge
                 command.Parameters.Add(New SqliteParameter(p.Key, If(p.Value, DBNull.Value)))
             Next
             Using reader As SqliteDataReader = command.ExecuteReader()
+                Dim reported As Integer = 0
                 Do
                     If reader.FieldCount > 0 Then
-                        Dim result As New QueryResult
+                        Dim result As New QueryResult With {.AffectedBefore = Math.Max(reader.RecordsAffected, 0) - reported}
+                        reported += result.AffectedBefore
                         For i = 0 To reader.FieldCount - 1
                             result.Columns.Add(reader.GetName(i))
                         Next
@@ -65,7 +69,7 @@ Public Class SqlBridge
                         results.Add(result)
                     End If
                 Loop While reader.NextResult()
-                rowsAffected = Math.Max(reader.RecordsAffected, 0)
+                rowsAffected = Math.Max(reader.RecordsAffected, 0) - reported
             End Using
         End Using
         Return results

@@ -191,6 +191,7 @@ Public Class TdsServer
             Return
         End Try
         For Each result In results
+            If result.AffectedBefore > 0 Then Done(w, If(inProc, &HFF, &HFD), &H11, result.AffectedBefore, &HC3)
             WriteResult(w, result)
             Done(w, If(inProc, &HFF, &HFD), &H11, result.Rows.Count)
         Next

@@ -62,6 +62,17 @@ Namespace DevExpress.XtraGrid
             If view.OptionsClipboard.CopyColumnHeaders = Utils.DefaultBoolean.False Then ClipboardCopyMode = DataGridViewClipboardCopyMode.EnableWithoutHeaderText
         End Sub
 
+        ''' <summary>A row added through the binding source gets the focus, so the bound text boxes show it.</summary>
+        Protected Overrides Sub OnDataSourceChanged(e As EventArgs)
+            MyBase.OnDataSourceChanged(e)
+            If TypeOf DataSource Is BindingSource Then AddHandler CType(DataSource, BindingSource).ListChanged, AddressOf FocusAddedRow
+        End Sub
+
+        Private Sub FocusAddedRow(sender As Object, e As ListChangedEventArgs)
+            Dim source = CType(sender, BindingSource)
+            If e.ListChangedType = ListChangedType.ItemAdded AndAlso source.Position <> e.NewIndex Then source.Position = e.NewIndex
+        End Sub
+
         ''' <summary>A ticked check box is written to its row at once.</summary>
         Protected Overrides Sub OnCurrentCellDirtyStateChanged(e As EventArgs)
             MyBase.OnCurrentCellDirtyStateChanged(e)
