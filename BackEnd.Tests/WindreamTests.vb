@@ -93,7 +93,8 @@ Public Class WindreamTests
     <Fact>
     Public Sub GetIndicesByObjecttype_ListsTheTypesAttributes()
         Assert.Equal({"Text", "Number", "Day", "Tags", "Numbers", "Done"}, clsWD_GET.GetIndicesByObjecttype("Akte"))
-        Assert.Equal(10, clsWD_GET.GetTypeOfIndexAsIntByName("Tags") - 4087)
+        Assert.Equal(4097, clsWD_GET.GetTypeOfIndexAsIntByName("Tags"))
+        Assert.Equal(0, clsWD_GET.GetTypeOfIndexAsIntByName("Missing"))
     End Sub
 
     <Fact>
