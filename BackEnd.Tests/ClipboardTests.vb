@@ -5,19 +5,8 @@ Imports LanbeLio
 Public Class ClipboardTests
     Private ReadOnly _search As String = Path.Combine(Path.GetTempPath(), "search-" & Guid.NewGuid.ToString("N") & ".wdf")
 
-    Private Shared ReadOnly Opener As String = Path.Combine(Path.GetTempPath(), "opener-" & Guid.NewGuid.ToString("N"))
-
-    ''' <summary>The system's opener is replaced by one that notes what it was asked to open.</summary>
-    Shared Sub New()
-        Directory.CreateDirectory(Opener)
-        File.WriteAllText(Path.Combine(Opener, "xdg-open"), "#!/bin/sh" & vbLf & "echo ""$1"" >> """ & Path.Combine(Opener, "opened") & """" & vbLf)
-        Process.Start("chmod", "+x " & Path.Combine(Opener, "xdg-open")).WaitForExit()
-        Environment.SetEnvironmentVariable("PATH", Opener & ":" & Environment.GetEnvironmentVariable("PATH"))
-    End Sub
-
     Public Sub New()
         Dialogs.Watch()
-        File.Delete(Path.Combine(Opener, "opened"))
         File.WriteAllText(_search, "<WMSearchProfile TargetProgID=""WMOSrch.WMIndexSearch""><Index name=""Nr"">@Clipboard</Index><Index name=""Alt"">@CLIPBOARD/@Zwischenablage/@clipboard</Index></WMSearchProfile>")
         Dim connection As String = Database.Fresh(
             "INSERT INTO TBDD_USER (USERNAME, MODULE_DDCBSEARCHER, RECORD_ADMIN) VALUES ('" & Environment.UserName & "', 1, 1);" &
@@ -66,7 +55,7 @@ Public Class ClipboardTests
             Assert.Equal("R-0816", CURR_MATCH_RESULT)
             Assert.Equal(2, TEMP_FILES.Count)
             Assert.DoesNotContain("windream-Suche", Dialogs.Texts())
-            Assert.Equal(TEMP_FILES, File.ReadAllLines(Path.Combine(Opener, "opened")))
+            Assert.Equal(TEMP_FILES, Dialogs.Opened())
             main.Close()
             Assert.All(TEMP_FILES, Sub(f) Assert.False(File.Exists(f)))
         End Using

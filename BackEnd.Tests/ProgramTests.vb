@@ -12,6 +12,7 @@ Public Class ProgramTests
 
     Public Sub New()
         Dialogs.Watch()
+        ClassLogger.Init("", "", True)
         MyConnectionString = _connection
         clsDatabase.Init(_connection)
         clsDatabase.Init(_connection, True)
@@ -25,7 +26,6 @@ Public Class ProgramTests
 
     <Fact>
     Public Sub Start_RunsTheSplashStepsAndClosingLogsOut()
-        ClassLogger.Init("", "", True)
         SaveConfigValue("MyConnectionString", _connection)
         Dim main As New frmMain
         Assert.NotEqual("INVALID USER", ERROR_INIT)
@@ -112,18 +112,26 @@ Public Class ProgramTests
     End Sub
 
     <Fact>
-    Public Sub SettingsDialog_MasksThePasswordAndKeepsItsChoices()
+    Public Sub SettingsDialog_MasksThePasswordKeepsItsChoicesAndOpensItsFolders()
         Using dialog As New frmConfig_Basic
             dialog.Show()
             Assert.DoesNotContain(Database.Password, dialog.txtActualConnection.Text)
             Assert.Contains("XXXXX", dialog.txtActualConnection.Text)
             dialog.chkLogErrorsOnly.Checked = Not LogErrorsOnly
             Dim expected As Boolean = dialog.chkLogErrorsOnly.Checked
-            Assert.True(LoadMyConfig(), "load")
-            Assert.True(expected = LogErrorsOnly, "log errors only")
+            Assert.True(LoadMyConfig())
+            Assert.Equal(expected, LogErrorsOnly)
             dialog.TabControl1.SelectedIndex = 1
             dialog.chkWDMaximized.Checked = Not LanbeLio.My.MySettings.Default.WDSearch_maximized
-            Assert.True(dialog.chkWDMaximized.Checked = LanbeLio.My.MySettings.Default.WDSearch_maximized, "maximized")
+            Assert.Equal(dialog.chkWDMaximized.Checked, LanbeLio.My.MySettings.Default.WDSearch_maximized)
+            dialog.btnApplicationFolder.PerformClick()
+            dialog.Button1.PerformClick()
+            Dim waited As Integer = 0
+            While Dialogs.Opened().Length < 2 AndAlso waited < 50
+                Threading.Thread.Sleep(100)
+                waited += 1
+            End While
+            Assert.Equal({Application.UserAppDataPath, ClassLogger.DateiSpeicherort}.OrderBy(Function(f) f), Dialogs.Opened().OrderBy(Function(f) f))
         End Using
     End Sub
 
