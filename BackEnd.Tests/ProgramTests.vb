@@ -124,6 +124,9 @@ Public Class ProgramTests
             dialog.TabControl1.SelectedIndex = 1
             dialog.chkWDMaximized.Checked = Not LanbeLio.My.MySettings.Default.WDSearch_maximized
             Assert.Equal(dialog.chkWDMaximized.Checked, LanbeLio.My.MySettings.Default.WDSearch_maximized)
+            LanbeLio.My.MySettings.Default.Save()
+            LanbeLio.My.MySettings.Default.Reload()
+            Assert.Equal(dialog.chkWDMaximized.Checked, LanbeLio.My.MySettings.Default.WDSearch_maximized)
             dialog.btnApplicationFolder.PerformClick()
             dialog.Button1.PerformClick()
             Dim waited As Integer = 0
