@@ -20,6 +20,15 @@ Public Class clsSearch
     Private Declare Function ShowWindow Lib "user32" (ByVal handle As IntPtr, ByVal nCmdShow As Integer) As Integer
 
     ''' <summary>
+    ''' Opens a file, folder or link as the system opens things of its kind. Mono can't on Linux,
+    ''' where xdg-open does.
+    ''' </summary>
+    Public Shared Function StartInfoToOpen(target As String) As ProcessStartInfo
+        If Environment.OSVersion.Platform = PlatformID.Unix Then Return New ProcessStartInfo("xdg-open", Chr(34) & target & Chr(34))
+        Return New ProcessStartInfo(target)
+    End Function
+
+    ''' <summary>
     ''' Returns "" on success, Nothing when the base search file is missing, and an error text for
     ''' the other failures.
     ''' </summary>
@@ -105,12 +114,7 @@ Public Class clsSearch
                     Dim X As New Process
                     ' The file itself is started, so the shell opens it with the program
                     ' associated with its extension.
-                    X.StartInfo.FileName = tempSearchFullName
-                    ' Mono cannot open a file by its kind; on Linux xdg-open does.
-                    If Environment.OSVersion.Platform = PlatformID.Unix Then
-                        X.StartInfo.FileName = "xdg-open"
-                        X.StartInfo.Arguments = Chr(34) & tempSearchFullName & Chr(34)
-                    End If
+                    X.StartInfo = StartInfoToOpen(tempSearchFullName)
 
                     If My.Settings.WDSearch_maximized = True Then
                         X.StartInfo.WindowStyle = ProcessWindowStyle.Maximized

@@ -142,14 +142,14 @@ Public Class frmConfig_Basic
     End Sub
     Private Sub LinkLabel1_LinkClicked(sender As Object, e As LinkLabelLinkClickedEventArgs) Handles LinkLabel1.LinkClicked
         LinkLabel1.LinkVisited = True
-        OpenWithSystem("http://www.vendor-support.example/Support")
+        System.Diagnostics.Process.Start(clsSearch.StartInfoToOpen("http://www.vendor-support.example/Support"))
     End Sub
 
     Private Sub btnApplicationFolder_Click(sender As Object, e As EventArgs) Handles btnApplicationFolder.Click
-        OpenWithSystem(System.Windows.Forms.Application.UserAppDataPath)
+        Process.Start(clsSearch.StartInfoToOpen(System.Windows.Forms.Application.UserAppDataPath))
     End Sub
     Private Sub Button1_Click(sender As Object, e As EventArgs) Handles Button1.Click
-        OpenWithSystem(ClassLogger.DateiSpeicherort)
+        Process.Start(clsSearch.StartInfoToOpen(ClassLogger.DateiSpeicherort))
     End Sub
 
     ''' <summary>
@@ -192,16 +192,5 @@ Public Class frmConfig_Basic
     End Sub
 
     Private Sub txtPasswort_TextChanged(sender As Object, e As EventArgs) Handles txtPasswort.TextChanged
-    End Sub
-
-    ''' <summary>
-    ''' Opens a folder or link as the system does; Mono can't on Linux, where xdg-open does.
-    ''' </summary>
-    Private Shared Sub OpenWithSystem(target As String)
-        If Environment.OSVersion.Platform = PlatformID.Unix Then
-            Process.Start("xdg-open", Chr(34) & target & Chr(34))
-        Else
-            Process.Start(target)
-        End If
     End Sub
 End Class

@@ -190,6 +190,12 @@ Public Class TdsServer
             Failure(w, 50000, ex.Message.Replace(vbCr, "").Replace(vbLf, " ").Trim(), If(inProc, &HFE, &HFD))
             Return
         End Try
+        WriteResults(w, results, affected, inProc)
+    End Sub
+
+    ''' <summary>The result sets with the counts of changed rows between them, and the end of the
+    ''' batch (or, in a procedure, its return status and end).</summary>
+    Private Shared Sub WriteResults(w As BinaryWriter, results As List(Of QueryResult), affected As Integer, inProc As Boolean)
         For Each result In results
             If result.AffectedBefore > 0 Then Done(w, If(inProc, &HFF, &HFD), &H11, result.AffectedBefore, &HC3)
             WriteResult(w, result)
@@ -230,10 +236,7 @@ Public Class TdsServer
                 For Each name In _bridge.DatabaseNames()
                     result.Rows.Add(New Object() {name, CInt(New FileInfo(_bridge.DatabaseFile(name)).Length \ 1024), DBNull.Value})
                 Next
-                WriteResult(w, result)
-                Done(w, &HFF, &H11, result.Rows.Count)
-                w.Write(CByte(&H79)) : w.Write(0)
-                Done(w, &HFE, 0, 0)
+                WriteResults(w, New List(Of QueryResult) From {result}, 0, True)
             Case Else
                 Failure(w, 2812, "Could not find stored procedure '" & procedure & "'.", &HFE)
         End Select

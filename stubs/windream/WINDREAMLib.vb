@@ -93,18 +93,25 @@ Namespace WINDREAMLib
             End Set
         End Property
 
+        ''' <summary>The session that holds the document's lock, or Nothing.</summary>
+        Private Function LockHolder() As Object
+            Dim holder As Object = Nothing
+            SyncLock WMStore.Locks
+                WMStore.Locks.TryGetValue(Key.ToLowerInvariant(), holder)
+            End SyncLock
+            Return holder
+        End Function
+
         Public ReadOnly Property aLocked As Boolean
             Get
-                SyncLock WMStore.Locks
-                    Return WMStore.Locks.ContainsKey(Key.ToLowerInvariant())
-                End SyncLock
+                Return LockHolder() IsNot Nothing
             End Get
         End Property
 
         Public Sub lock()
             SyncLock WMStore.Locks
-                Dim holder As Object = Nothing
-                If WMStore.Locks.TryGetValue(Key.ToLowerInvariant(), holder) AndAlso holder IsNot Session Then
+                Dim holder As Object = LockHolder()
+                If holder IsNot Nothing AndAlso holder IsNot Session Then
                     Throw New COMException("The document '" & Key & "' is locked by another session")
                 End If
                 WMStore.Locks(Key.ToLowerInvariant()) = Session
@@ -117,30 +124,27 @@ Namespace WINDREAMLib
             End SyncLock
         End Sub
 
-        ''' <summary>Writes the object type and index values; the document must be locked by this session.</summary>
-        Public Sub Save()
-            SyncLock WMStore.Locks
-                Dim holder As Object = Nothing
-                If Not WMStore.Locks.TryGetValue(Key.ToLowerInvariant(), holder) OrElse holder IsNot Session Then
-                    Throw New COMException("The document '" & Key & "' is not locked")
-                End If
-            End SyncLock
+        ''' <summary>Replaces the document's record in the store; Nothing removes it.</summary>
+        Private Sub StoreRecord(record As XElement)
             Dim data As XElement = WMStore.Load()
             Dim old As XElement = WMStore.Document(data, Key)
             If old IsNot Nothing Then old.Remove()
-            data.Add(New XElement(Record))
+            If record IsNot Nothing Then data.Add(record)
             WMStore.Save(data)
         End Sub
 
+        ''' <summary>Writes the object type and index values; the document must be locked by this session.</summary>
+        Public Sub Save()
+            If LockHolder() IsNot Session Then Throw New COMException("The document '" & Key & "' is not locked")
+            StoreRecord(New XElement(Record))
+        End Sub
+
         Public Sub Delete()
-            If aLocked AndAlso WMStore.Locks(Key.ToLowerInvariant()) IsNot Session Then Throw New COMException("The document '" & Key & "' is locked")
+            If aLocked AndAlso LockHolder() IsNot Session Then Throw New COMException("The document '" & Key & "' is locked")
             File.Delete(WMStore.FilePath(Key))
             Dim versions As String = Path.Combine(WMStore.Root, ".versions", Key.TrimStart("\"c).Replace("\"c, "_"c))
             If Directory.Exists(versions) Then Directory.Delete(versions, True)
-            Dim data As XElement = WMStore.Load()
-            Dim old As XElement = WMStore.Document(data, Key)
-            If old IsNot Nothing Then old.Remove()
-            WMStore.Save(data)
+            StoreRecord(Nothing)
             unlock()
         End Sub
 
@@ -192,12 +196,11 @@ Namespace WINDREAMLib
         End Sub
 
         Public Function GetWMObjectRelationByName(name As String) As WMObjectRelation
-            Dim data As XElement = WMStore.Load()
             Select Case Kind & "/" & name.ToLowerInvariant()
                 Case "objecttype/typeattributes"
                     Return New WMObjectRelationClass(Record.Elements("attribute").Select(Function(a) New WMObject(Session, "typeattribute", a.@name, a)))
                 Case "typeattribute/attribute"
-                    Return New WMObjectRelationClass({New WMObject(Session, "attribute", Key, WMStore.Attribute(data, Key))})
+                    Return New WMObjectRelationClass({New WMObject(Session, "attribute", Key, WMStore.Attribute(WMStore.Load(), Key))})
                 Case "document/accessright"
                     Return New WMObjectRelationClass(Record.Elements("right").Select(Function(r) New WMObject(Session, "accessright", r.@user, r)))
                 Case "accessright/accessrightuserorgroup"
@@ -246,7 +249,6 @@ Namespace WINDREAMLib
     Public Class WMSession
         Private _loggedIn As Boolean
         Friend UserName As String
-        Friend EventsOn As New Dictionary(Of Integer, Boolean)
 
         Public ReadOnly Property aLoggedin As Boolean
             Get
@@ -263,9 +265,9 @@ Namespace WINDREAMLib
             If Not _loggedIn Then Throw New COMException("The session is not logged in")
         End Sub
 
+        ''' <summary>The stand-in raises no events, so there is nothing to switch.</summary>
         Public Sub SwitchEvents(comEvent As Integer, switchOn As Boolean)
             CheckLogin()
-            EventsOn(comEvent) = switchOn
         End Sub
 
         Public Function GetWMObjectTypes(entity As WMEntity) As WMObjects
