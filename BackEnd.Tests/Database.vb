@@ -21,6 +21,8 @@ Module Database
             _bridge.RunScript(name, script)
         End If
         clsLogger.LOGG_MSG = ""
+        ' The program never opens a proxy connection; one left by an earlier test would take its queries.
+        clsDatabase.DB_PROXY_INITIALIZED = False
         Return String.Format("Server=127.0.0.1,{0};Database={1};User Id={2};Password={3};", _server.Port, name, Login, Password)
     End Function
 End Module
