@@ -15,6 +15,7 @@ Public Class ClipboardTests
             "INSERT INTO TBCBS_USER_PROFILE (PROFILE_ID, USER_ID) VALUES (1, 1);" &
             "INSERT INTO TBCBS_PROFILE_PROCESS (PROFILE_ID, PROC_NAME) VALUES (1, '" & Process.GetCurrentProcess.ProcessName.ToUpper & "');")
         ClassLogger.Init("", "", True)
+        LoadMyConfig()
         SaveConfigValue("MyConnectionString", connection)
         MONITORING_ACTIVE = True
         CURR_MATCH_RESULT = Nothing

@@ -13,6 +13,7 @@ Public Class ProgramTests
     Public Sub New()
         Dialogs.Watch()
         ClassLogger.Init("", "", True)
+        LoadMyConfig()
         MyConnectionString = _connection
         clsDatabase.Init(_connection)
         clsDatabase.Init(_connection, True)
