@@ -124,6 +124,13 @@ Namespace WINDREAMLib
             End SyncLock
         End Sub
 
+        ''' <summary>The folder that keeps the document's earlier versions.</summary>
+        Private ReadOnly Property VersionsFolder As String
+            Get
+                Return Path.Combine(WMStore.Root, ".versions", Key.TrimStart("\"c).Replace("\"c, "_"c))
+            End Get
+        End Property
+
         ''' <summary>Replaces the document's record in the store; Nothing removes it.</summary>
         Private Sub StoreRecord(record As XElement)
             Dim data As XElement = WMStore.Load()
@@ -140,10 +147,10 @@ Namespace WINDREAMLib
         End Sub
 
         Public Sub Delete()
-            If aLocked AndAlso LockHolder() IsNot Session Then Throw New COMException("The document '" & Key & "' is locked")
+            Dim holder As Object = LockHolder()
+            If holder IsNot Nothing AndAlso holder IsNot Session Then Throw New COMException("The document '" & Key & "' is locked")
             File.Delete(WMStore.FilePath(Key))
-            Dim versions As String = Path.Combine(WMStore.Root, ".versions", Key.TrimStart("\"c).Replace("\"c, "_"c))
-            If Directory.Exists(versions) Then Directory.Delete(versions, True)
+            If Directory.Exists(VersionsFolder) Then Directory.Delete(VersionsFolder, True)
             StoreRecord(Nothing)
             unlock()
         End Sub
@@ -211,7 +218,7 @@ Namespace WINDREAMLib
 
         ''' <summary>Keeps a copy of the current content as a new version.</summary>
         Public Sub CreateVersion2(keepLocked As Boolean, historyText As String, comment As String)
-            Dim folder As String = Path.Combine(WMStore.Root, ".versions", Key.TrimStart("\"c).Replace("\"c, "_"c))
+            Dim folder As String = VersionsFolder
             Directory.CreateDirectory(folder)
             Dim number As Integer = Directory.GetFiles(folder).Length + 1
             File.Copy(WMStore.FilePath(Key), Path.Combine(folder, number.ToString()), True)
