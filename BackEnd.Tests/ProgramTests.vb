@@ -140,16 +140,24 @@ Public Class ProgramTests
     End Sub
 
     <Fact>
-    Public Sub WindowLocation_WritesTheFirstBoundsAndRestoresMaximized()
+    Public Sub WindowLocation_WritesTheFirstBoundsRestoresSavedOnesAndMaximized()
         Dim name As String = "frmTest" & Guid.NewGuid.ToString("N")
+        Dim saved As New ClassLayout(Path.Combine(Application.UserAppDataPath, name & "-PositionSize.xml"))
         Using form As New Form With {.Name = name, .StartPosition = FormStartPosition.Manual, .Location = New Drawing.Point(0, 20), .Size = New Drawing.Size(300, 200)}
             ClassWindowLocation.LoadFormLocationSize(form)
             Assert.Equal(New Drawing.Size(300, 200), form.Size)
-            Dim saved As New ClassLayout(Path.Combine(Application.UserAppDataPath, name & "-PositionSize.xml"))
             Assert.Equal({"PositionX=0", "PositionY=20", "Width=300", "Height=200"}, saved.Load().Select(Function(s) s._name & "=" & s._value))
             saved.Save(saved.Load().Select(Function(s) New ClassSetting(s._name, "5000")).ToList())
             ClassWindowLocation.LoadFormLocationSize(form)
             Assert.Equal(FormWindowState.Maximized, form.WindowState)
+        End Using
+        ' A form that starts centred, as frmMain does, takes the saved bounds in its Load.
+        saved.Save({New ClassSetting("PositionX", 120), New ClassSetting("PositionY", 90), New ClassSetting("Width", 320), New ClassSetting("Height", 210)}.ToList())
+        Using form As New Form With {.Name = name, .StartPosition = FormStartPosition.CenterScreen}
+            AddHandler form.Load, Sub() ClassWindowLocation.LoadFormLocationSize(form)
+            form.Show()
+            Application.DoEvents()
+            Assert.Equal(New Drawing.Rectangle(120, 90, 320, 210), form.Bounds)
         End Using
     End Sub
 

@@ -49,6 +49,8 @@ Public Class ClassWindowLocation
                 ' Only a positive X moves the form, so a window saved at X 0 or below keeps its
                 ' default placement. Bounds are reapplied after every entry.
                 If X > 0 Then
+                    ' Mono centres a CenterScreen form after Load; .NET placed it before Load.
+                    form.StartPosition = FormStartPosition.Manual
                     form.Location = New Point(X, Y)
                     form.Size = New Size(Width, Height)
                 End If
