@@ -55,6 +55,9 @@ Public Class AdministrationTests
         Assert.Equal(Environment.UserName, Scalar("SELECT ADDED_WHO FROM TBCBS_PROFILES WHERE NAME = 'Deliveries'"))
         Assert.Equal(Environment.UserName, Scalar("SELECT CHANGED_WHO FROM TBCBS_PROFILES WHERE NAME = 'Deliveries'"))
         Assert.Equal("c.wdf", Scalar("SELECT WD_SEARCH FROM TBCBS_PROFILES WHERE NAME = 'Deliveries'"))
+        _dialog.txtProcessName.Text = "xmessage"
+        _dialog.btnLinkProcessPRofile.PerformClick()
+        Assert.Equal(Scalar("SELECT GUID FROM TBCBS_PROFILES WHERE NAME = 'Deliveries'"), Scalar("SELECT PROFILE_ID FROM TBCBS_PROFILE_PROCESS"))
         Focus(_dialog.GridControl1, "NAME", "Orders")
         Assert.Equal("Orders", _dialog.NAMETextBox.Text)
         Type(_dialog.COMMENTTextBox, "changed")

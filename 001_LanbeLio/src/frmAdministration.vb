@@ -40,6 +40,9 @@ Public Class frmAdministration
                 ' Update writes it.
                 TBCBS_PROFILESBindingSource.EndEdit()
                 TBCBS_PROFILESTableAdapter.Update(MyDataset.TBCBS_PROFILES)
+                ' The boxes show the saved row's values, a new profile's ID too: Mono does not
+                ' pass a changed row on to bound controls once editing has ended.
+                TBCBS_PROFILESBindingSource.ResetBindings(False)
 
                 Status_Changed("Profil gespeichert - " & Now.ToString, Color.Yellow)
             Else
