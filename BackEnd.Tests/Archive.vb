@@ -12,12 +12,14 @@ Module Archive
                          <attribute name="Text" type="1"/><attribute name="Number" type="2"/>
                          <attribute name="Day" type="5"/><attribute name="Tags" type="4097"/>
                          <attribute name="Numbers" type="4098"/><attribute name="Done" type="4"/>
+                         <attribute name="Time" type="9"/>
                          <objecttype name="Akte">
                              <attribute name="Text"/><attribute name="Number"/><attribute name="Day"/>
-                             <attribute name="Tags"/><attribute name="Numbers"/><attribute name="Done"/>
+                             <attribute name="Tags"/><attribute name="Numbers"/><attribute name="Done"/><attribute name="Time"/>
                          </objecttype>
                          <right user="Readers" rights="1"/>
                          <right user="Editors" rights="3"/>
+                         <right user="svc" rights="1"/>
                      </windream>
         config.Save(Path.Combine("W:", ".windream.xml"))
         clsWindream.MY_WDSESSION = Nothing

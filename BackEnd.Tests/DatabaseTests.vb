@@ -40,6 +40,7 @@ Public Class DatabaseTests
             waited += 1
         End While
         Assert.Equal(1, clsDatabase.Execute_Scalar("SELECT COUNT(*) FROM TBDD_USER WHERE USERNAME = 'bob'"))
+        WaitForLog("Finished executing Async database operation: INSERT INTO TBDD_USER (USERNAME) VALUES ('bob')")
     End Sub
 
     <Fact>
@@ -60,6 +61,8 @@ Public Class DatabaseTests
         Assert.Contains("Error in Execute_non_Query: ", clsLogger.LOGG_MSG)
         Assert.Null(clsDatabase.Execute_Scalar("SELECT X FROM MISSING_TABLE"))
         Assert.Contains("SQL: SELECT X FROM MISSING_TABLE", clsLogger.LOGG_MSG)
+        clsDatabase.Execute_non_Query_Async("DELETE FROM MISSING_TABLE")
+        WaitForLog("Error in Execute_non_Query_Async: ")
     End Sub
 
     <Fact>
@@ -76,6 +79,14 @@ Public Class DatabaseTests
         clsDatabase.Execute_non_Query("UPDATE TBPMO_SERVICE_RIGHT_CONFIG SET AD_USER_PW = '" & New clsEncryption("<ENCRYPTION_KEY>").EncryptData("wrong") & "'")
         Assert.False(clsWindream.PMO_CREATE_PERSONIFIED_LOGIN())
         Assert.False(clsWD_GET.WDFile_exists(doc, True))
+    End Sub
+
+    Private Shared Sub WaitForLog(text As String)
+        For i = 1 To 50
+            If clsLogger.LOGG_MSG.Contains(text) Then Exit For
+            Threading.Thread.Sleep(100)
+        Next
+        Assert.Contains(text, clsLogger.LOGG_MSG)
     End Sub
 
     Private Function modCurrentAdmin() As Boolean

@@ -21,6 +21,9 @@ Public Class WindreamTests
         Dim doc = Archive.Import("In\a.txt")
         Assert.Equal("content of In\a.txt", File.ReadAllText(Path.Combine("W:", "In", "a.txt")))
         Assert.True(clsWD_GET.WDFile_exists(doc))
+        ' A source that cannot be read leaves no locked, partly imported document behind.
+        Assert.False(clsWD_SET.Stream_File("missing.txt", "W:\b.txt"))
+        Assert.False(File.Exists(Path.Combine("W:", "b.txt")))
     End Sub
 
     <Fact>
@@ -29,6 +32,13 @@ Public Class WindreamTests
         Assert.True(clsWD_SET.IndexFile(doc, "Text", "ACME", "Akte"))
         Assert.True(clsWD_SET.IndexFile(doc, "Number", "1 250", "Akte"))
         Assert.True(clsWD_SET.IndexFile(doc, "Day", "2026-12-15", "Akte"))
+        Assert.True(clsWD_SET.IndexFile(doc, "Time", "14:30", "Akte"))
+        ' A vector index that holds an empty list takes new values as well.
+        Dim document = clsWindream.MY_WDSESSION.GetWMObjectByPath(WINDREAMLib.WMEntity.WMEntityDocument, "\a.txt")
+        document.lock()
+        document.SetVariableValue("Tags", New Object() {})
+        document.Save()
+        document.unlock()
         Assert.True(clsWD_SET.IndexFile(doc, "Tags", "blue", "Akte"))
         Assert.True(clsWD_SET.IndexFile(doc, "Tags", "red", "Akte"))
         Assert.True(clsWD_SET.IndexFile(doc, "Tags", "blue", "Akte"))
@@ -36,6 +46,7 @@ Public Class WindreamTests
         Assert.Equal("ACME", Archive.Value(doc, "Text"))
         Assert.Equal(1250, Archive.Value(doc, "Number"))
         Assert.Equal(#12/15/2026#, Archive.Value(doc, "Day"))
+        Assert.Equal(#2:30:00 PM#, Archive.Value(doc, "Time"))
         Assert.Equal(New Object() {"blue", "red"}, Archive.Value(doc, "Tags"))
         Assert.Equal(New Object() {1234}, Archive.Value(doc, "Numbers"))
         Assert.Equal("Akte", clsWindream.MY_WDSESSION.GetWMObjectByPath(WINDREAMLib.WMEntity.WMEntityDocument, "\a.txt").aObjectType.aName)
@@ -47,6 +58,9 @@ Public Class WindreamTests
         Dim doc = Archive.Import("a.txt")
         Assert.False(clsWD_SET.IndexFile(doc, "Number", "abc", "Akte"))
         Assert.Null(Archive.Value(doc, "Number"))
+        Dialogs.Watch()
+        Assert.False(clsWD_SET.IndexFile(doc, "Text", "x", "Rechnung"))
+        Assert.Contains("is not matching the passed objecttype (Rechnung)", Dialogs.Texts())
         Assert.False(clsWindream.MY_WDSESSION.GetWMObjectByPath(WINDREAMLib.WMEntity.WMEntityDocument, "\a.txt").aLocked)
     End Sub
 
@@ -87,12 +101,13 @@ Public Class WindreamTests
         Assert.Equal("R", clsWD_GET.Get_File_Rights(doc, "readers"))
         Assert.Equal("RW", clsWD_GET.Get_File_Rights(doc, "Editors"))
         Assert.Equal("", clsWD_GET.Get_File_Rights(doc, "nobody"))
+        Assert.Equal("", clsWD_GET.Get_File_Rights(doc, "Reader"))
         Assert.Null(clsWD_GET.Get_File_Rights("W:\missing.txt", "svc"))
     End Sub
 
     <Fact>
     Public Sub GetIndicesByObjecttype_ListsTheTypesAttributes()
-        Assert.Equal({"Text", "Number", "Day", "Tags", "Numbers", "Done"}, clsWD_GET.GetIndicesByObjecttype("Akte"))
+        Assert.Equal({"Text", "Number", "Day", "Tags", "Numbers", "Done", "Time"}, clsWD_GET.GetIndicesByObjecttype("Akte"))
         Assert.Equal(4097, clsWD_GET.GetTypeOfIndexAsIntByName("Tags"))
         Assert.Equal(0, clsWD_GET.GetTypeOfIndexAsIntByName("Missing"))
     End Sub

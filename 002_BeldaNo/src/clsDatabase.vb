@@ -41,8 +41,8 @@ Public Class clsDatabase
 
     End Function
     Public Shared Function Return_Datatable(selectStatement As String, Optional use_proxy As Boolean = False)
+        Dim selectConnection As New SqlConnection()
         Try
-            Dim selectConnection As New SqlConnection()
 
             If use_proxy And DB_PROXY_INITIALIZED Then
                 selectConnection.ConnectionString = _ProxyconnectionString
@@ -63,6 +63,7 @@ Public Class clsDatabase
         Catch ex As Exception
             clsLogger.Add("Error in Return_Datatable: " & ex.Message, True)
             clsLogger.Add(">> SQL: " & selectStatement, False)
+            selectConnection.Close()
 
             If GUI Then MsgBox("Unexpected Error in Return_Datatable: " & vbCrLf & ex.Message, MsgBoxStyle.Critical)
             Return Nothing
@@ -70,8 +71,8 @@ Public Class clsDatabase
 
     End Function
     Public Shared Function Execute_non_Query(executeStatement As String, Optional use_proxy As Boolean = False)
+        Dim msSQLConnection As New SqlConnection()
         Try
-            Dim msSQLConnection As New SqlConnection()
 
 
             If use_proxy And DB_PROXY_INITIALIZED Then
@@ -95,6 +96,7 @@ Public Class clsDatabase
         Catch ex As Exception
             clsLogger.Add("Error in Execute_non_Query: " & ex.Message, True)
             clsLogger.Add(">> SQL: " & executeStatement, False)
+            msSQLConnection.Close()
 
             If GUI Then MsgBox(ex.Message, MsgBoxStyle.Critical, "Unexpected Error in Execute_non_Query:")
             Return False
@@ -106,6 +108,7 @@ Public Class clsDatabase
         Dim msSQLConnection As New SqlConnection()
         Dim scommand As SqlCommand
         Dim AsyncCB As New AsyncCallback(AddressOf Execute_non_Query_Async_Callback)
+        Dim started As Boolean = False
 
         Try
             msSQLConnection.ConnectionString = _connectionString
@@ -113,27 +116,39 @@ Public Class clsDatabase
             scommand = msSQLConnection.CreateCommand()
             scommand.CommandText = ExecuteCMD
             scommand.BeginExecuteNonQuery(AsyncCB, scommand)
+            ' Once the statement runs, the callback closes the command and its connection.
+            started = True
             Exit Sub
         Catch ex As Exception
             clsLogger.Add("Error in Execute_non_Query_Async: " & ex.Message, True)
             clsLogger.Add("SQL: " & ExecuteCMD, False)
 
         Finally
-            If scommand IsNot Nothing Then scommand.Dispose()
-            msSQLConnection.Close()
+            If Not started Then
+                If scommand IsNot Nothing Then scommand.Dispose()
+                msSQLConnection.Close()
+            End If
         End Try
     End Sub
 
     Private Shared Sub Execute_non_Query_Async_Callback(ByVal result As IAsyncResult)
         Dim command As SqlCommand = DirectCast(result.AsyncState, SqlCommand)
-        Dim RowsAffected As Int32 = command.EndExecuteNonQuery(result)
-        clsLogger.Add(String.Format("Finished executing Async database operation: {0}", command.CommandText), False)
+        Try
+            Dim RowsAffected As Int32 = command.EndExecuteNonQuery(result)
+            clsLogger.Add(String.Format("Finished executing Async database operation: {0}", command.CommandText), False)
+        Catch ex As Exception
+            clsLogger.Add("Error in Execute_non_Query_Async: " & ex.Message, True)
+            clsLogger.Add("SQL: " & command.CommandText, False)
+        Finally
+            command.Connection.Close()
+            command.Dispose()
+        End Try
     End Sub
 
 
     Public Shared Function Execute_Scalar(scalarCommand As String, Optional use_proxy As Boolean = False)
+        Dim sSQLDB As New SqlConnection()
         Try
-            Dim sSQLDB As New SqlConnection()
             Dim scomand As SqlCommand
             Dim scaOutput As Object
 
@@ -156,6 +171,7 @@ Public Class clsDatabase
         Catch ex As Exception
             clsLogger.Add("Error in Execute_Scalar: " & ex.Message, True)
             clsLogger.Add("SQL: " & scalarCommand, False)
+            sSQLDB.Close()
 
             If GUI Then MsgBox(ex.Message, MsgBoxStyle.Critical, "Unexpected Error in Execute_non_Query:")
             Return Nothing

@@ -258,8 +258,8 @@ Public Class clsWD_GET
             Return CInt(myreturn)
         Catch ex As Exception
             ' Nothing in an Integer function yields 0, the same value as
-            ' WMObjectVariableValueTypeUndefined, so a failed lookup cannot be told apart from
-            ' that type.
+            ' WMObjectVariableValueTypeUndefined, so a failed lookup is told apart only by the log.
+            clsLogger.Add(String.Format("Unexpected error in GetTypeOfIndexAsIntByName ({0}): {1}", indexname, ex.Message), True)
             Return Nothing
         End Try
     End Function
@@ -299,26 +299,27 @@ Public Class clsWD_GET
                 ' item of its own relation.
                 Dim relAccRightUserGroup = oWMObject.GetWMObjectRelationByName(clsWD_GET.REL_Document_AccessRight)
                 Dim retstring = ""
+                Dim rights As Integer = WMAccessRightUndefined
                 For Each oAccessRight In relAccRightUserGroup
                     dwAccessRight = oAccessRight.GetVariableValue(COL_AccessRight_AccessRight)
                     Dim rel_AccessRight_UserOrGroup = oAccessRight.getwmobjectrelationbyname(clsWD_GET.REL_AccessRight_UserOrGroup)
                     Dim accesright_user_or_group =
                     rel_AccessRight_UserOrGroup.item(0).aName
-                    ' The match is a case-insensitive Contains, not equality, so any user or group
-                    ' name that holds the given name as a substring counts, and every such entry
-                    ' adds its rights.
-                    If accesright_user_or_group.ToString.ToLower.Contains(username.ToLower) Then
+                    ' The name must equal the given one, ignoring case, and every such entry adds
+                    ' its rights.
+                    If accesright_user_or_group.ToString.ToLower = username.ToLower Then
 
                         If clsCURRENT.LOG_ERRORS_ONLY = False Then
                             clsLogger.Add(" >> right for user was found", False)
                         End If
 
-                        ' Read replaces the string while Write and Admin append, so flags 7 give
-                        ' "RWA" and 3 give "RW". A later matching entry with Read starts over, and
-                        ' one without Read adds to the earlier result.
-                        If dwAccessRight And WMAccessRightRead Then retstring = "R"
-                        If dwAccessRight And WMAccessRightWrite Then retstring += "W"
-                        If dwAccessRight And WMAccessRightAdmin Then retstring += "A"
+                        ' The rights of all matching entries are joined, so flags 7 give "RWA" and
+                        ' 3 give "RW", whatever the order of the entries.
+                        rights = rights Or dwAccessRight
+                        retstring = ""
+                        If rights And WMAccessRightRead Then retstring = "R"
+                        If rights And WMAccessRightWrite Then retstring += "W"
+                        If rights And WMAccessRightAdmin Then retstring += "A"
                     End If
                 Next
 

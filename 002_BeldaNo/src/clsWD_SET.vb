@@ -200,13 +200,15 @@ Public Class clsWD_SET
         MsgBox(NewError, MsgBoxStyle.Critical)
         clsLogger.Add(NewError, True)
         oWM.Save()
-        oWM.Save()
+        oWM.unlock()
         Return False
       End If
 
       Try
         oWM.Save()
       Catch ex As Exception
+        clsLogger.Add("Unexpected Error saving the objecttype '" & _objecttype & "': " & ex.Message, True)
+        oWM.unlock()
         Return False
       End Try
 
@@ -388,7 +390,7 @@ Public Class clsWD_SET
 
             Case 9
               If Not clsCURRENT.LOG_ERRORS_ONLY Then clsLogger.Add(" >> type of windreamIndex WMObjectVariableValueTypeTime")
-              vType = vType
+              vType = CDate(valueWD)
 
             Case 3
               If Not clsCURRENT.LOG_ERRORS_ONLY Then clsLogger.Add(" >> type of windreamIndex WMObjectVariableValueTypeFloat")
@@ -546,6 +548,9 @@ Public Class clsWD_SET
 #Region "Kopierfunktion"
 
   Public Shared Function Stream_File(ByVal filenameQuelle As String, ByVal filenameZiel As String, Optional ImportAll As Boolean = False)
+    Dim aWMStream
+    Dim oWM
+    Dim filePath As String = ""
 
     Try
       Dim ext As String = Path.GetExtension(filenameQuelle)
@@ -558,9 +563,6 @@ Public Class clsWD_SET
       End If
 
       Dim oFile
-      Dim aWMStream
-      Dim oWM
-      Dim filePath As String = ""
 
       Dim directory As String = Path.GetDirectoryName(filenameZiel)
       ' The stripped path is used for all archive calls. The full filenameZiel is kept for the
@@ -712,6 +714,16 @@ Public Class clsWD_SET
 
     Catch ex As Exception
       clsLogger.Add("Unexpected Error in Stream File: " & ex.Message, True)
+      ' As in the checks above, a document made before the failure is closed, unlocked and
+      ' deleted again.
+      If Not oWM Is Nothing Then
+        Try
+          If Not aWMStream Is Nothing Then aWMStream.Close()
+          oWM.Unlock()
+        Catch
+        End Try
+        Delete_WDFile(filePath)
+      End If
       Return False
     End Try
 
@@ -797,8 +809,14 @@ Public Class clsWD_SET
 
         ' When every entry equals deleteValue, coPI is never dimensioned, and Nothing is written
         ' as the new value.
-        woMain.SetVariableValue(vktIndexName, coPI)
-        woMain.Save()
+        Try
+          woMain.SetVariableValue(vktIndexName, coPI)
+          woMain.Save()
+        Catch ex As Exception
+          clsLogger.Add("Unexpected Error in saving windream file: " & ex.Message)
+          woMain.Unlock()
+          Return False
+        End Try
         clsLogger.Add(" >> The new vectorvalues were saved!")
 
         Try

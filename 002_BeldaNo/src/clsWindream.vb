@@ -385,8 +385,9 @@ Public Class clsWindream
 
                     For Each var In arr_Indexwerte
                         If Not var Is Nothing Then
-                            ' A value already present is logged and not added again.
-                            If Not arr_Vektorwerte.Contains(var) Then
+                            ' A value already present is logged and not added again. A stored list
+                            ' without values leaves the array Nothing until the first one is added.
+                            If arr_Vektorwerte Is Nothing OrElse Not arr_Vektorwerte.Contains(Convert_VectorType(vType, CStr(var))) Then
                                 ReDim Preserve arr_Vektorwerte(icounter)
                                 arr_Vektorwerte(icounter) = Convert_VectorType(vType, CStr(var))
                                 icounter += 1
@@ -404,7 +405,7 @@ Public Class clsWindream
                         ' The array stays Nothing until the first value is added, so Contains is
                         ' only called once it exists.
                         If Not arr_Vektorwerte Is Nothing Then
-                            If Not arr_Vektorwerte.Contains(var) Then
+                            If Not arr_Vektorwerte.Contains(Convert_VectorType(vType, CStr(var))) Then
                                 ReDim Preserve arr_Vektorwerte(icounter)
                                 arr_Vektorwerte(icounter) = Convert_VectorType(vType, CStr(var))
                                 icounter += 1
