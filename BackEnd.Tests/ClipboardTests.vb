@@ -63,6 +63,27 @@ Public Class ClipboardTests
     End Sub
 
     <Fact>
+    Public Sub ClipboardSearch_RunsEveryProfileOfTheProgramOnceWithTheMatchAsText()
+        LoadMyConfig()
+        clsDatabase.Init(MyConnectionString)
+        clsDatabase.Execute_non_Query("UPDATE TBCBS_PROFILES SET REGEX_EXPRESSION = 'R&D-\d+'")
+        clsDatabase.Execute_non_Query("INSERT INTO TBCBS_PROFILES (NAME, WD_SEARCH, REGEX_EXPRESSION) VALUES ('Orders', '" & _search & "', 'R&D-\d{4}')")
+        clsDatabase.Execute_non_Query("INSERT INTO TBCBS_USER_PROFILE (PROFILE_ID, USER_ID) VALUES (2, 1)")
+        clsDatabase.Execute_non_Query("INSERT INTO TBCBS_PROFILE_PROCESS (PROFILE_ID, PROC_NAME) SELECT 2, PROC_NAME FROM TBCBS_PROFILE_PROCESS")
+        Using main As New frmMain
+            main.Show()
+            Application.DoEvents()
+            Process.Start("xdotool", "windowfocus --sync " & main.Handle.ToString).WaitForExit()
+            Copy("Order R&D-4711 of today")
+            Copy("again R&D-4711")
+            Assert.Equal(2, TEMP_FILES.Count)
+            Assert.All(TEMP_FILES, Sub(f) Assert.Equal("R&D-4711", XElement.Load(f).Element("Index").Value))
+            Assert.DoesNotContain("Write XmlSearch", Dialogs.Texts())
+            main.Close()
+        End Using
+    End Sub
+
+    <Fact>
     Public Sub ClipboardSearch_IgnoresProgramsOutsideTheProfiles()
         Using main As New frmMain
             main.Show()

@@ -23,6 +23,7 @@ Public Class WindowTests
             Assert.Equal(other.Id.ToString, PROC_PID)
             Assert.Equal("xmessage", PROC_Name)
             Assert.Equal("First program", PROC_WindowTitle.TrimEnd(vbNullChar))
+            Assert.Equal("First program", clsWINDOWSApi.GetCaption())
         Finally
             other.Kill()
         End Try

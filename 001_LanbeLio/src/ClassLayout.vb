@@ -19,22 +19,24 @@ Public Class ClassLayout
 
     Public Sub Save(ByVal settings As List(Of ClassSetting))
         ' XmlWriter.Create overwrites an existing file, so every Save replaces the whole list.
-        Dim writer As XmlWriter = XmlWriter.Create(_filename, _settings)
-        writer.WriteStartDocument()
-        writer.WriteStartElement("Settings")
+        ' The writer is closed on an error as well, so the file is not left open.
+        Using writer As XmlWriter = XmlWriter.Create(_filename, _settings)
+            writer.WriteStartDocument()
+            writer.WriteStartElement("Settings")
 
-        For Each setting As ClassSetting In settings
-            writer.WriteStartElement("Setting")
-            writer.WriteAttributeString("name", setting._name)
-            ' A Nothing value throws here because ToString is called on it.
-            writer.WriteAttributeString("value", setting._value.ToString())
+            For Each setting As ClassSetting In settings
+                writer.WriteStartElement("Setting")
+                writer.WriteAttributeString("name", setting._name)
+                ' A Nothing value throws here because ToString is called on it.
+                writer.WriteAttributeString("value", setting._value.ToString())
+                writer.WriteEndElement()
+            Next
+
             writer.WriteEndElement()
-        Next
-
-        writer.WriteEndElement()
-        writer.WriteEndDocument()
-        writer.Dispose()
-        writer.Close()
+            writer.WriteEndDocument()
+            writer.Dispose()
+            writer.Close()
+        End Using
     End Sub
 
     Public Function Load() As List(Of ClassSetting)
@@ -48,21 +50,23 @@ Public Class ClassLayout
             Return result
         Else
             _reader = XmlReader.Create(_filename)
-
-            While _reader.Read()
-                If _reader.IsStartElement() Then
-                    ' Setting elements are picked up at any depth. A missing attribute yields
-                    ' Nothing for that field.
-                    If _reader.Name = "Setting" Then
-                        name = _reader("name")
-                        setting = New ClassSetting(name, _reader("value"))
-                        result.Add(setting)
+            ' The reader is closed on an error as well, so the file is not left open.
+            Using _reader
+                While _reader.Read()
+                    If _reader.IsStartElement() Then
+                        ' Setting elements are picked up at any depth. A missing attribute yields
+                        ' Nothing for that field.
+                        If _reader.Name = "Setting" Then
+                            name = _reader("name")
+                            setting = New ClassSetting(name, _reader("value"))
+                            result.Add(setting)
+                        End If
                     End If
-                End If
-            End While
+                End While
 
-            _reader.Dispose()
-            _reader.Close()
+                _reader.Dispose()
+                _reader.Close()
+            End Using
             Return result
         End If
     End Function

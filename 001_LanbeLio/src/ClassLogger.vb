@@ -93,6 +93,11 @@ Public Class ClassLogger
                 CloseFile()
             Catch ex As Exception
                 ShowErrorMessage()
+                ' The stream is released even when its last write fails once more on closing.
+                Try
+                    CloseFile()
+                Catch
+                End Try
             End Try
         Else
             ShowErrorMessage()
@@ -134,8 +139,8 @@ Public Class ClassLogger
     ''' <returns>True, wenn in die Datei geschrieben werden kann.</returns>
     Private Shared Function OpenFile(ByVal DateiSpeicherort As String, ByVal DateiPrefix As String)
         Try
-            If DateiSpeicherort <> Nothing And CheckIsLogWritable() Then
-                Dim dateiname As String = logDateiname
+            If DateiSpeicherort <> Nothing Then
+                Dim dateiname As String = Path.Combine(DateiSpeicherort, DateiPrefix & Date.Now.ToString("yyyy_MM_dd") & ".txt")
                 My.Computer.FileSystem.WriteAllText(dateiname, String.Empty, True)
                 StreamWriter = New StreamWriter(dateiname, True, System.Text.Encoding.UTF8)
             End If

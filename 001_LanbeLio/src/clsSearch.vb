@@ -75,10 +75,11 @@ Public Class clsSearch
             ' kept.
             fileContents = fileContents.Replace("Í", "Ö")
             ' String.Replace is case-sensitive, so only these three spellings are filled in; other
-            ' casings stay in the file.
-            fileContents = fileContents.Replace("@Clipboard", CURR_MATCH_RESULT)
-            fileContents = fileContents.Replace("@CLIPBOARD", CURR_MATCH_RESULT)
-            fileContents = fileContents.Replace("@Zwischenablage", CURR_MATCH_RESULT)
+            ' casings stay in the file. The match goes in as XML text, so "&" or "<" in it stay text.
+            Dim match_xml As String = Security.SecurityElement.Escape(CURR_MATCH_RESULT)
+            fileContents = fileContents.Replace("@Clipboard", match_xml)
+            fileContents = fileContents.Replace("@CLIPBOARD", match_xml)
+            fileContents = fileContents.Replace("@Zwischenablage", match_xml)
 
 
             Try
@@ -89,13 +90,14 @@ Public Class clsSearch
                     My.Computer.FileSystem.WriteAllText(tempSearchFullName, fileContents, False, encoding_mine)
                     If LogErrorsOnly = False Then ClassLogger.Add(" ...wrote Text to windream_temp_search: " & tempSearchFullName)
 
-                    Dim sr As New IO.StreamReader(tempSearchFullName, encoding_mine)
-                    Dim xtr As New Xml.XmlTextReader(sr)
-                    ' External references in the file are not fetched while it is parsed.
-                    xtr.XmlResolver = Nothing
                     Dim xml_Temp_Search As New Xml.XmlDocument()
-                    xml_Temp_Search.Load(xtr)
-                    xtr.Close()
+                    Using sr As New IO.StreamReader(tempSearchFullName, encoding_mine)
+                        Dim xtr As New Xml.XmlTextReader(sr)
+                        ' External references in the file are not fetched while it is parsed.
+                        xtr.XmlResolver = Nothing
+                        xml_Temp_Search.Load(xtr)
+                        xtr.Close()
+                    End Using
                     ' This overwrites the text written above. XmlDocument.Save picks the encoding
                     ' named in the XML declaration, or UTF-8 if there is none.
                     xml_Temp_Search.Save(tempSearchFullName)
@@ -122,13 +124,15 @@ Public Class clsSearch
                         X.StartInfo.WindowStyle = ProcessWindowStyle.Normal
                     End If
 
-                    X.Start()
-                    Dim ID = X.MainWindowHandle
+                    ' Start gives False when a running program takes the file over; then there is
+                    ' no process here to read a window handle of.
+                    Dim started As Boolean = X.Start()
+                    Dim ID = If(started, X.MainWindowHandle, IntPtr.Zero)
                     System.Threading.Thread.Sleep(1000) 'warten, um zu sehen, ob sie fallengelassen wird.
 
                     Dim mybounds As RECT
                     ' These bounds are only logged.
-                    GetWindowRect(X.MainWindowHandle, mybounds)
+                    If started Then GetWindowRect(X.MainWindowHandle, mybounds)
 
                     If LogErrorsOnly = False Then
                         ClassLogger.Add(" ...Top-Position: " & mybounds.Top.ToString)

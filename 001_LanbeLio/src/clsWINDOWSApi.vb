@@ -23,8 +23,8 @@ Public Class clsWINDOWSApi
     End Function
 
     ''' <summary>
-    ''' Returns Nothing when no process owns the foreground window; otherwise it returns whatever
-    ''' WindowTitle holds.
+    ''' Returns Nothing when no process owns the foreground window; otherwise it returns the title
+    ''' of that window.
     ''' </summary>
     Public Shared Function GetCaption() As String
         Dim WindowTitle As New StringBuilder(256)
@@ -37,15 +37,15 @@ Public Class clsWINDOWSApi
         If procId = 0 Then
             Return Nothing
         Else
-
+            GetWindowText(h, WindowTitle, WindowTitle.Capacity)
             tmp_str = WindowTitle.ToString
 
             Return tmp_str
         End If
     End Function
     ''' <summary>
-    ''' Returns False when a top-level title contains windowname or equals it ignoring case, and
-    ''' also on error. If no window matches, the function ends without a Return and yields Nothing.
+    ''' Returns True when a top-level title contains windowname or equals it ignoring case. On error
+    ''' it returns False; if no window matches, the function ends without a Return and yields Nothing.
     ''' </summary>
     Public Shared Function IsRelevantWindow(windowname As String)
         Try
@@ -55,7 +55,7 @@ Public Class clsWINDOWSApi
                 If LogErrorsOnly = False Then ClassLogger.Add(" ... top-window Name: " & w.MainWindowTitle)
                 If w.MainWindowTitle.Contains(windowname) Or w.MainWindowTitle.ToLower = windowname.ToLower Then
                     Console.WriteLine(w.MainWindowTitle)
-                    Return False
+                    Return True
                 End If
             Next
 

@@ -259,6 +259,13 @@ Public Class frmAdministration
 
 
         Try
+            Dim x As Integer
+            Try
+                ' Same guard as in Refresh_Profile_user: no profile, no reload.
+                x = GUIDTextBox.Text
+            Catch ex As Exception
+                Exit Sub
+            End Try
             TBCBS_PROFILE_PROCESSTableAdapter.Connection.ConnectionString = MyConnectionString
             TBCBS_PROFILE_PROCESSTableAdapter.Fill(Me.MyDataset.TBCBS_PROFILE_PROCESS, GUIDTextBox.Text)
         Catch ex As Exception

@@ -14,6 +14,7 @@ Public Class frmConfig_Basic
             Dim conn As New SqlConnection(newConnectionString)
             Me.Cursor = Cursors.WaitCursor
             conn.Open()
+            conn.Close()
             Me.Cursor = Cursors.Default
             Dim Frage As String = "Die Verbindung wurde erfolgreich aufgebaut!" _
                            & vbNewLine & "Möchten Sie diese Verbindung nun in der Anwendung speichern?"
@@ -41,10 +42,9 @@ Public Class frmConfig_Basic
                 Dim builder As New SqlConnectionStringBuilder
                 builder.ConnectionString = MyConnectionString
                 Dim enteredConnection = conn.ConnectionString
-                ' Replace masks every occurrence of the password text in the shown string. An
-                ' empty password makes String.Replace throw, and the catch reports it after the
-                ' config has already been saved.
-                If Not chkbxUserAut.Checked Then enteredConnection = enteredConnection.Replace(builder.Password, "XXXXX")
+                ' Replace masks every occurrence of the password text in the shown string; an
+                ' empty password has nothing to mask.
+                If Not chkbxUserAut.Checked And builder.Password <> "" Then enteredConnection = enteredConnection.Replace(builder.Password, "XXXXX")
                 txtActualConnection.Text = enteredConnection
             End If
         Catch ex As Exception
@@ -61,6 +61,7 @@ Public Class frmConfig_Basic
         Load_Databases()
     End Sub
     Public Sub Load_Databases()
+        Dim conn As New SqlConnection()
         Try
             Me.Cursor = Cursors.WaitCursor
             Dim builder As New SqlConnectionStringBuilder
@@ -75,7 +76,7 @@ Public Class frmConfig_Basic
             Else
                 newConnectionString = "Server=" & txtServer.Text & ";User Id=" & txtUser.Text & ";Password=" & txtPasswort.Text & ";"
             End If
-            Dim conn As New SqlConnection(newConnectionString)
+            conn.ConnectionString = newConnectionString
             conn.Open()
             Dim cmd As New SqlCommand("sp_databases", conn)
             cmd.CommandType = CommandType.StoredProcedure
@@ -89,9 +90,11 @@ Public Class frmConfig_Basic
                 cmbDatenbank.DroppedDown = True
             Else
                 MsgBox("The standard-databases could not be retrieved. The default database will be set!" & vbNewLine & "Check rights in sql-server for user: " & txtUser.Text, MsgBoxStyle.Exclamation)
+                cmbDatenbank.Text = "DD_ECM"
             End If
             conn.Close()
         Catch ex As Exception
+            conn.Close()
             If ex.Message.ToLower.Contains("he standard-databases") Or ex.Message.ToLower.Contains("ie standard-datenbanken") Then cmbDatenbank.Text = "DD_ECM"
             MsgBox(ex.Message, MsgBoxStyle.Critical, "Error in Load Databases:")
         End Try
@@ -113,7 +116,7 @@ Public Class frmConfig_Basic
                 ' Only the substring "Trusted" selects Windows authentication; any other string is
                 ' read as a SQL login.
                 If Not MyConnectionString.Contains("Trusted") Then
-                    actualConnection = actualConnection.Replace(builder.Password, "XXXXX")
+                    If builder.Password <> "" Then actualConnection = actualConnection.Replace(builder.Password, "XXXXX")
                     txtUser.Text = builder.UserID
                     chkbxUserAut.Checked = False
                 Else

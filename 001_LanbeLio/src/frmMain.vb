@@ -14,8 +14,8 @@ Public Class frmMain
     End Sub
 
     ''' <summary>
-    ''' Only profile rows whose PROC_NAME equals PROC_Name, ignoring case, are tested. A repeated
-    ''' match ends the loop early.
+    ''' Only profile rows whose PROC_NAME equals PROC_Name, ignoring case, are tested. A match
+    ''' repeated from the copy before ends the loop early.
     ''' </summary>
     Private Sub _Watcher_Changed(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles _Watcher.Changed
 
@@ -25,6 +25,7 @@ Public Class frmMain
 
         Dim DataObjekt As IDataObject = Clipboard.GetDataObject
         Dim MATCHING_FOUND As Boolean = False
+        Dim LAST_MATCH_RESULT = CURR_MATCH_RESULT
 
         CLIPBOARD_TEXT = Clipboard.GetText
         For Each UserProfileRow As DataRow In DT_USER_PROFILES.Rows
@@ -36,10 +37,11 @@ Public Class frmMain
 
                 If Match.Success Then
 
-                    ' The whole match is compared with the last one, so copying the same value
-                    ' again starts no new search. For example, copying "4711" twice runs one
-                    ' search, and copying "4712" afterwards runs another.
-                    If Match.Groups(0).Value <> CURR_MATCH_RESULT Then
+                    ' The whole match is compared with the one of the copy before, so copying the
+                    ' same value again starts no new search, while every profile that matches a new
+                    ' copy runs. For example, copying "4711" twice runs one search, and copying
+                    ' "4712" afterwards runs another.
+                    If Match.Groups(0).Value <> LAST_MATCH_RESULT Then
 
                         CURR_MATCH_RESULT = Match.Groups(0).Value
 
@@ -106,6 +108,7 @@ Public Class frmMain
             My.Settings.Save()
 
         Catch ex As Exception
+            ClassLogger.Add("Unexpected error while closing: " & ex.Message)
         End Try
 
         Try
@@ -200,14 +203,14 @@ Public Class frmMain
 
     ''' <summary>
     ''' Monitoring is off while the admin dialog is open, so copies made there start no search.
-    ''' Afterwards it is always switched on.
+    ''' Afterwards it is as the tray menu left it.
     ''' </summary>
     Private Sub btnAdminConfig_Click(sender As Object, e As EventArgs) Handles btnAdminConfig.Click
         TimerClose.Stop()
         MONITORING_ACTIVE = False
         frmAdministration.ShowDialog()
         TimerClose.Start()
-        MONITORING_ACTIVE = True
+        MONITORING_ACTIVE = (tsmiChangeState.Tag = "stop")
     End Sub
 
     Private Sub TimerClose_Tick(sender As Object, e As EventArgs) Handles TimerClose.Tick

@@ -85,7 +85,7 @@ Public NotInheritable Class frmSplash
         Catch ex As Exception
             ' Any exception ends here, so the worker completes normally and the splash still
             ' closes.
-            MsgBox("Unexpected Error in bw_DoWork: " & vbCrLf, MsgBoxStyle.Critical)
+            MsgBox("Unexpected Error in bw_DoWork: " & vbCrLf & ex.Message, MsgBoxStyle.Critical)
         End Try
 
     End Sub

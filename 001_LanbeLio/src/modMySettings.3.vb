@@ -45,11 +45,12 @@ Partial Public Module modMySettings
         Dim Layout As New ClassLayout("" & Application.UserAppDataPath & "\System.xml")
 
         Layout.Save(settings)
+        Return True
     End Function
     ''' <summary>
     ''' Only the four connection keys are applied and any other names are ignored.
     ''' </summary>
-    Public Function LoadMyConfig() As Boolean
+    Public Function LoadMySystemConfig() As Boolean
         Dim Layout As New ClassLayout("" & Application.UserAppDataPath & "\System.xml")
         Dim row As List(Of ClassSetting)
 
@@ -68,6 +69,7 @@ Partial Public Module modMySettings
                     PASSWORD = r._value
             End Select
         Next
+        Return True
     End Function
 
 End Module
