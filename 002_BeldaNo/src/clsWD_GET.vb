@@ -313,15 +313,16 @@ Public Class clsWD_GET
                             clsLogger.Add(" >> right for user was found", False)
                         End If
 
-                        ' The rights of all matching entries are joined, so flags 7 give "RWA" and
-                        ' 3 give "RW", whatever the order of the entries.
+                        ' The rights of all matching entries are joined, whatever their order.
                         rights = rights Or dwAccessRight
-                        retstring = ""
-                        If rights And WMAccessRightRead Then retstring = "R"
-                        If rights And WMAccessRightWrite Then retstring += "W"
-                        If rights And WMAccessRightAdmin Then retstring += "A"
                     End If
                 Next
+
+                ' Read, Write and Admin give their letters in this order, so flags 7 give "RWA"
+                ' and 3 give "RW".
+                If rights And WMAccessRightRead Then retstring = "R"
+                If rights And WMAccessRightWrite Then retstring += "W"
+                If rights And WMAccessRightAdmin Then retstring += "A"
 
                 Return retstring
 
