@@ -42,9 +42,10 @@ Public Class frmConfig_Basic
                 Dim builder As New SqlConnectionStringBuilder
                 builder.ConnectionString = MyConnectionString
                 Dim enteredConnection = conn.ConnectionString
-                ' Replace masks every occurrence of the password text in the shown string; an
-                ' empty password has nothing to mask.
-                If Not chkbxUserAut.Checked And builder.Password <> "" Then enteredConnection = enteredConnection.Replace(builder.Password, "XXXXX")
+                ' Replace masks every occurrence of the password text in the shown string. An
+                ' empty password makes String.Replace throw, and the catch reports it after the
+                ' config has already been saved.
+                If Not chkbxUserAut.Checked Then enteredConnection = enteredConnection.Replace(builder.Password, "XXXXX")
                 txtActualConnection.Text = enteredConnection
             End If
         Catch ex As Exception
@@ -116,7 +117,7 @@ Public Class frmConfig_Basic
                 ' Only the substring "Trusted" selects Windows authentication; any other string is
                 ' read as a SQL login.
                 If Not MyConnectionString.Contains("Trusted") Then
-                    If builder.Password <> "" Then actualConnection = actualConnection.Replace(builder.Password, "XXXXX")
+                    actualConnection = actualConnection.Replace(builder.Password, "XXXXX")
                     txtUser.Text = builder.UserID
                     chkbxUserAut.Checked = False
                 Else

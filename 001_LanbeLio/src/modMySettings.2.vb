@@ -37,7 +37,7 @@ Module modMySettings
                         mySetting.ConnectionString = row("Value")
                         Dim DecryptedPassword As String
                         ' Decryption is only attempted when the stored string contains a password.
-                        If mySetting.ConnectionString.Contains("Password=") And mySetting.Password <> "" Then
+                        If mySetting.ConnectionString.Contains("Password=") Then
                             Dim myEncryption As New clsEncryption("YOUR_ENCRYPTION_KEY")
                             Try
                                 DecryptedPassword = myEncryption.DecryptData(mySetting.Password)

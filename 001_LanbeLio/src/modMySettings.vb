@@ -31,7 +31,7 @@ Module modMySettings
                         sqlB.ConnectionString = row.Item("Value")
                         ' The builder rewrites keyword synonyms such as "pwd" to "Password", so
                         ' this check catches either spelling.
-                        If sqlB.ConnectionString.Contains("Password=") = True And sqlB.Password <> "" Then
+                        If sqlB.ConnectionString.Contains("Password=") = True Then
                             Dim clsEncryption As New clsEncryption("<ENCRYPTION_KEY>")
                             Try
                                 ' A value that cannot be decrypted is kept and used as a plain
