@@ -661,6 +661,8 @@ Public Class clsWD_SET
           Delete_WDFile(filePath)
           Return False
         End If
+        ' The document is saved and unlocked now, so a later failure keeps it.
+        oWM = Nothing
 
         ' The size is read through the file system path. A target that does not exist there throws
         ' and ends in the outer Catch with False.
