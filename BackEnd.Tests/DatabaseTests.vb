@@ -34,13 +34,8 @@ Public Class DatabaseTests
         Assert.Equal(1, clsDatabase.Execute_Scalar("SELECT COUNT(*) FROM TBDD_USER WHERE LOGGED_IN = 1"))
         Assert.Null(clsDatabase.Execute_Scalar("SELECT WD_UNICODE FROM TBCS_CONFIGURATION WHERE GUID = 2"))
         clsDatabase.Execute_non_Query_Async("INSERT INTO TBDD_USER (USERNAME) VALUES ('bob')")
-        Dim waited As Integer = 0
-        While clsDatabase.Execute_Scalar("SELECT COUNT(*) FROM TBDD_USER WHERE USERNAME = 'bob'") = 0 AndAlso waited < 50
-            Threading.Thread.Sleep(100)
-            waited += 1
-        End While
-        Assert.Equal(1, clsDatabase.Execute_Scalar("SELECT COUNT(*) FROM TBDD_USER WHERE USERNAME = 'bob'"))
         WaitForLog("Finished executing Async database operation: INSERT INTO TBDD_USER (USERNAME) VALUES ('bob')")
+        Assert.Equal(1, clsDatabase.Execute_Scalar("SELECT COUNT(*) FROM TBDD_USER WHERE USERNAME = 'bob'"))
     End Sub
 
     <Fact>
