@@ -8,7 +8,7 @@ cd "$(dirname "$0")"
 dotnet build Back_end.slnx -v q -nologo >/dev/null
 standin="mono stubs/sqlserver/bin/Debug/SqlServerStandIn.exe"
 data="${LANBELIO_DATA:-data}"
-[ -f "$data/DD_ECM.db" ] || $standin --data "$data" --database DD_ECM --input 001_LanbeLio/database/schema.sql
+[ -f "$data/DD_ECM.db" ] || $standin --data "$data" --database DD_ECM --input LanbeLio/database/schema.sql
 if ! (exec 3<>/dev/tcp/127.0.0.1/1433) 2>/dev/null; then
   $standin --data "$data" --login sa --password "${SA_PASSWORD:-Sa-Passw0rd}" > "$data/server.log" 2>&1 &
   sleep 1
@@ -18,4 +18,4 @@ if [ -z "${DISPLAY:-}" ]; then
   Xvfb :77 -screen 0 1280x1024x24 >/dev/null 2>&1 &
   sleep 1
 fi
-exec mono 001_LanbeLio/src/bin/Debug/LanbeLio.exe
+exec mono LanbeLio/src/bin/Debug/LanbeLio.exe

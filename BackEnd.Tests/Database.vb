@@ -14,7 +14,7 @@ Module Database
         End If
         Dim name As String = "DB" & Guid.NewGuid.ToString("N")
         Dim source As String = Path.GetDirectoryName(GetType(Database).Assembly.Location)
-        _bridge.RunScript(name, Path.Combine(source, "..", "..", "..", "001_LanbeLio", "database", "schema.sql"))
+        _bridge.RunScript(name, Path.Combine(source, "..", "..", "..", "LanbeLio", "database", "schema.sql"))
         If data <> "" Then
             Dim script As String = Path.Combine(_bridge.DataFolder, name & ".sql")
             File.WriteAllText(script, data)
