@@ -29,7 +29,7 @@ Public Class clsWD_GET
     Private Const WMObjectVariableValueTypeTime As Integer = 9
     Private Const WMObjectVariableValueTypeVariant As Integer = 10
 
-    'máscaras
+    'masks
     Private Const WMObjectVariableValueTypeMask As Integer = &HFFF&
     Private Const WMObjectVariableValueFlagMask As Integer = &HFFFFF000
     Private Const WMObjectVariableValueTypeVector As Integer = &H1000
@@ -127,9 +127,7 @@ Public Class clsWD_GET
         Try
             ' This returns the collection already held in clsWindream without querying the server
             ' again.
-            Dim oObjecttypes As WINDREAMLib.WMObjects = clsWindream.oObjecttypes
-
-            Return oObjecttypes
+            Return clsWindream.oObjecttypes
         Catch ex As Exception
             MsgBox("Errormessage:" + vbNewLine + ex.Message, MsgBoxStyle.Critical, "Fehler beim Auslesen der Objekttypen")
             Return Nothing
@@ -240,9 +238,7 @@ Public Class clsWD_GET
     Public Shared Function WD_PATH_EXISTS(substring_path As String)
         Try
 
-            Dim wm = MY_WDSESSION.WMObjectExists(2, substring_path, 0, 0)
-            Dim e = wm
-            Return e
+            Return MY_WDSESSION.WMObjectExists(WINDREAMLib.WMEntity.WMEntityFolder, substring_path, 0, 0)
 
         Catch ex As Exception
             clsLogger.Add(String.Format("Unexpected error in WD_PATH_EXISTS ({0}): {1} ", substring_path, ex.Message), True)
@@ -254,8 +250,7 @@ Public Class clsWD_GET
     Public Shared Function GetTypeOfIndexAsIntByName(indexname As String) As Integer
         Try
             Dim oAtt = MY_WDSESSION.GetWMObjectByName(WINDREAMLib.WMEntity.WMEntityAttribute, indexname)
-            Dim myreturn = oAtt.getVariableValue("dwAttrType")
-            Return CInt(myreturn)
+            Return CInt(oAtt.getVariableValue("dwAttrType"))
         Catch ex As Exception
             ' Nothing in an Integer function yields 0, the same value as
             ' WMObjectVariableValueTypeUndefined, so a failed lookup is told apart only by the log.
@@ -354,7 +349,6 @@ Public Class clsWD_GET
                 Dim oSearchResult As WMOSRCHLib.WMQuickSearch
                 Dim oIndexSearch As WMOSRCHLib.WMIndexSearch
                 Dim oObjecttypeSearch As WMOSRCHLib.WMObjectTypeSearch
-                Dim strWindreamAppName As String
 
                 Dim searchtype As Object
 
@@ -383,9 +377,6 @@ Public Class clsWD_GET
                 oIndexSearch = CreateObject("WMOSrch.WMIndexSearch")
 
                 oObjecttypeSearch = CreateObject("WMOSrch.WMObjectTypeSearch")
-
-                'windream connection
-                strWindreamAppName = strProgID.ToString.ToUpper
 
                 ' The ProgID is compared upper-cased, so the case stored in the profile does not
                 ' matter.
@@ -427,7 +418,6 @@ Public Class clsWD_GET
 
                 End If
 
-                Dim oHitResults As Object = oSearch.Execute
                 Return oSearch.execute
             Catch ex As Exception
                 MsgBox("Error in GetSearchDocuments: " & vbNewLine & ex.Message, MsgBoxStyle.Critical)

@@ -186,7 +186,7 @@ Public Class clsWD_SET
       ' type must already match _objecttype, or the call ends with False.
       If oWM.aObjectType.aName = "Standard" Then
         Try
-          oWM.aObjectType = clsWindream.MY_WDSESSION.GetWMObjectByName(WMObjectVariableValueTypeVariant, _objecttype)
+          oWM.aObjectType = clsWindream.MY_WDSESSION.GetWMObjectByName(WMEntity.WMEntityObjectType, _objecttype)
         Catch ex As Exception
           clsLogger.Add("Unexpected Error Setting the objecttype' " & _objecttype & "'!", True)
           clsLogger.Add("Error-Description: " & ex.Message, True)
@@ -331,13 +331,13 @@ Public Class clsWD_SET
 
           Dim indexIsVektor As Boolean = False
 
-          ' The cases use the same codes as the constants above. The &H1xxx cases are the vector
-          ' bit &H1000 plus a base type, e.g. &H1001 = 4096 + 1 for a string vector.
+          ' The &H1xxx cases are the vector bit &H1000 plus a base type, e.g. &H1001 = 4096 + 1 for
+          ' a string vector.
           Select Case _typeOfIndex
-            Case 1
+            Case WMObjectVariableValueTypeString
               If Not clsCURRENT.LOG_ERRORS_ONLY Then clsLogger.Add(" >> type of windreamIndex WMObjectVariableValueTypeString")
               vType = CStr(valueWD)
-            Case 2
+            Case WMObjectVariableValueTypeInteger
               If Not clsCURRENT.LOG_ERRORS_ONLY Then clsLogger.Add(" >> type of windreamIndex WMObjectVariableValueTypeInteger")
 
               ' Spaces are stripped before conversion, e.g. "1 000" becomes "1000". The IsNumeric
@@ -355,21 +355,21 @@ Public Class clsWD_SET
               vType = CInt(valueWD)
               valueIsInteger = True
 
-            Case 3
+            Case WMObjectVariableValueTypeFloat
               If Not clsCURRENT.LOG_ERRORS_ONLY Then clsLogger.Add(" >> type of windreamIndex WMObjectVariableValueTypeFloat")
               valueWD = valueWD.ToString.Replace(" ", "")
               vType = CDbl(valueWD)
-            Case 6
+            Case WMObjectVariableValueTypeFixedPoint
               If Not clsCURRENT.LOG_ERRORS_ONLY Then clsLogger.Add(" >> type of windreamIndex WMObjectVariableValueTypeFixedPoint")
               valueWD = valueWD.ToString.Replace(" ", "")
               vType = CDbl(valueWD)
               valueIsCurrency = True
-            Case 4
+            Case WMObjectVariableValueTypeBoolean
               If Not clsCURRENT.LOG_ERRORS_ONLY Then clsLogger.Add(" >> type of windreamIndex WMObjectVariableValueTypeBoolean")
 
               vType = CBool(valueWD)
               valueIsBoolean = True
-            Case 5
+            Case WMObjectVariableValueTypeDate
               If Not clsCURRENT.LOG_ERRORS_ONLY Then clsLogger.Add(" >> type of windreamIndex WMObjectVariableValueTypeDate")
 
               valueIsDatetime = True
@@ -377,28 +377,28 @@ Public Class clsWD_SET
               ' write below.
               vType = valueWD
 
-            Case 7
+            Case WMObjectVariableValueTypeTimeStamp
               If Not clsCURRENT.LOG_ERRORS_ONLY Then clsLogger.Add(" >> type of windreamIndex WMObjectVariableValueTypeTimeStamp")
               vType = CDbl(valueWD)
 
-            Case 8
+            Case WMObjectVariableValueTypeCurrency
               clsLogger.Add(" - type of windreamIndex WMObjectVariableValueTypeCurrency")
               ' CurrencyWrapper makes COM interop pass the Decimal as a COM currency value rather
               ' than as a decimal.
               Dim cwert As New CurrencyWrapper(CDec(valueWD))
               vType = cwert
 
-            Case 9
+            Case WMObjectVariableValueTypeTime
               If Not clsCURRENT.LOG_ERRORS_ONLY Then clsLogger.Add(" >> type of windreamIndex WMObjectVariableValueTypeTime")
               vType = CDate(valueWD)
 
-            Case 3
+            Case WMObjectVariableValueTypeFloat
               If Not clsCURRENT.LOG_ERRORS_ONLY Then clsLogger.Add(" >> type of windreamIndex WMObjectVariableValueTypeFloat")
               vType = CStr(valueWD)
-            Case 10
+            Case WMObjectVariableValueTypeVariant
               If Not clsCURRENT.LOG_ERRORS_ONLY Then clsLogger.Add(" >> type of windreamIndex WMObjectVariableValueTypeVariant")
               vType = CStr(valueWD)
-            Case &H2000
+            Case WMObjectVariableValueTypeFulltext
               If Not clsCURRENT.LOG_ERRORS_ONLY Then clsLogger.Add(" >> type of windreamIndex WMObjectVariableValueTypeFulltext")
               vType = CStr(valueWD)
 
@@ -570,7 +570,6 @@ Public Class clsWD_SET
       filePath = filenameZiel.Substring(2)
 
       If Not clsCURRENT.LOG_ERRORS_ONLY Then clsLogger.Add(" >> Datei kopieren von " & filenameQuelle & " nach " & filePath & ".")
-      Dim guid As New System.Guid("A80DEA54-B6BA-11D3-B3AC-00104B066E1A")
       ' The object is created from its ProgID. If that fails, the outer Catch returns False.
       oFile = CreateObject("WMOTool.WMFileIO")
       If Not clsCURRENT.LOG_ERRORS_ONLY Then clsLogger.Add(" >> filenamewindream => " & filePath)
@@ -579,7 +578,7 @@ Public Class clsWD_SET
       ' Clearing Err makes every Err.Number check below start from zero.
       Err.Clear()
 
-      clsWindream.MY_WDSESSION.switchEvents(1, False)
+      clsWindream.MY_WDSESSION.switchEvents(WMCOMEvent.wmEventWMObject, False)
       oWM = clsWindream.MY_WDSESSION.GetNewWMObjectFS(WMEntity.WMEntityDocument, filePath, WMObjectEditMode.WMEditModeOverwriteFS - WMObjectEditMode.WMEditModeRead)
 
       If Err.Number > 0 Then
@@ -856,12 +855,11 @@ Public Class clsWD_SET
         value = value.ToString.Replace(" ", "")
         Return CInt(value)
       Case &H1003
-        Dim value_ As String = value
-        value_ = value_.ToString.Replace(" ", "")
+        value = value.Replace(" ", "")
         ' Spaces are removed and points become commas. For example, "1 234.5" becomes "1234,5",
         ' which CDbl reads as 1234.5 only under a culture that uses the comma as the decimal
         ' separator.
-        Return CDbl(value_.Replace(".", ","))
+        Return CDbl(value.Replace(".", ","))
       Case &H1004
         Return CBool(value)
       Case &H1005

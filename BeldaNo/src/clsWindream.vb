@@ -323,7 +323,6 @@ Public Class clsWindream
     ''' unchanged.
     ''' </summary>
     Public Shared Function Convert_VectorType(vType As Object, value As String)
-        Dim retval As String
         Select Case vType
             Case 36865
                 Return value
@@ -337,9 +336,8 @@ Public Class clsWindream
             ' Spaces are removed and the dot becomes a comma, so "1 234.5" turns into "1234,5",
             ' which CDbl reads as 1234.5 under a culture with a comma decimal separator.
             Case 4099 ' Kommazahl
-                retval = value
-                retval = retval.ToString.Replace(" ", "")
-                Return CDbl(retval.Replace(".", ","))
+                value = value.Replace(" ", "")
+                Return CDbl(value.Replace(".", ","))
             Case 4100
                 Return CBool(value)
             Case 4101
