@@ -34,8 +34,6 @@ Public Class ClassLayout
 
             writer.WriteEndElement()
             writer.WriteEndDocument()
-            writer.Dispose()
-            writer.Close()
         End Using
     End Sub
 
@@ -63,9 +61,6 @@ Public Class ClassLayout
                         End If
                     End If
                 End While
-
-                _reader.Dispose()
-                _reader.Close()
             End Using
             Return result
         End If

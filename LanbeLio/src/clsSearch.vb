@@ -127,7 +127,6 @@ Public Class clsSearch
                     ' Start gives False when a running program takes the file over; then there is
                     ' no process here to read a window handle of.
                     Dim started As Boolean = X.Start()
-                    Dim ID = If(started, X.MainWindowHandle, IntPtr.Zero)
                     System.Threading.Thread.Sleep(1000) 'warten, um zu sehen, ob sie fallengelassen wird.
 
                     Dim mybounds As RECT
@@ -153,7 +152,7 @@ Public Class clsSearch
                     p = Process.GetProcesses()
                     Dim pr As Process
                     For Each pr In p
-                        Dim id As Integer = CInt(pr.Id)
+                        Dim id As Integer = pr.Id
                         Console.WriteLine(id.ToString & " " & pr.ProcessName)
 
                         ' Matching is a case-sensitive substring test on the process name, and

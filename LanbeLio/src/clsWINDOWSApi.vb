@@ -28,7 +28,6 @@ Public Class clsWINDOWSApi
     ''' </summary>
     Public Shared Function GetCaption() As String
         Dim WindowTitle As New StringBuilder(256)
-        Dim tmp_str As String
 
         Dim h As IntPtr = GetForegroundWindow()
 
@@ -38,9 +37,7 @@ Public Class clsWINDOWSApi
             Return Nothing
         Else
             GetWindowText(h, WindowTitle, WindowTitle.Capacity)
-            tmp_str = WindowTitle.ToString
-
-            Return tmp_str
+            Return WindowTitle.ToString
         End If
     End Function
     ''' <summary>

@@ -35,8 +35,7 @@ Public Class frmConfig_Basic
                     ' while MyConnectionString in memory keeps the plain text.
                     Dim oEnc As New clsEncryption("<ENCRYPTION_KEY>")
                     Dim sEncryptString As String = oEnc.EncryptData(txtPasswort.Text)
-                    Dim sDecryptString As String = sEncryptString
-                    newConnectionString = "Server=" & txtServer.Text & ";Database=" & cmbDatenbank.Text & ";User Id=" & txtUser.Text & ";Password=" & sDecryptString & ";"
+                    newConnectionString = "Server=" & txtServer.Text & ";Database=" & cmbDatenbank.Text & ";User Id=" & txtUser.Text & ";Password=" & sEncryptString & ";"
                 End If
                 SaveConfigValue("MyConnectionString", newConnectionString)
                 Dim builder As New SqlConnectionStringBuilder
@@ -65,11 +64,6 @@ Public Class frmConfig_Basic
         Dim conn As New SqlConnection()
         Try
             Me.Cursor = Cursors.WaitCursor
-            Dim builder As New SqlConnectionStringBuilder
-            builder.DataSource = txtServer.Text
-            builder.IntegratedSecurity = False
-            builder.UserID = txtUser.Text
-            builder.Password = txtPasswort.Text
             Dim newConnectionString As String
             ' The listing connection names no database, so it opens the login's default database.
             If chkbxUserAut.Checked Then

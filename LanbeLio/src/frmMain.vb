@@ -8,7 +8,7 @@ Public Class frmMain
 
     Private WithEvents _Watcher As ClipboardWatcher
 
-    Private Sub frmClipboardWatch_Disposed(sender As System.Object, e As System.EventArgs) Handles Me.Disposed
+    Private Sub frmMain_Disposed(sender As System.Object, e As System.EventArgs) Handles Me.Disposed
         _Watcher.Dispose()
 
     End Sub
@@ -23,7 +23,6 @@ Public Class frmMain
         ' The program in front is the one the text was copied in.
         clsWINDOWSApi.Get_ForegroundWindow_Info()
 
-        Dim DataObjekt As IDataObject = Clipboard.GetDataObject
         Dim MATCHING_FOUND As Boolean = False
         Dim LAST_MATCH_RESULT = CURR_MATCH_RESULT
 
@@ -31,8 +30,8 @@ Public Class frmMain
         For Each UserProfileRow As DataRow In DT_USER_PROFILES.Rows
             If PROC_Name.ToUpper = UserProfileRow("PROC_NAME").ToString.ToUpper Then
 
-                Dim MatchCodepage = UserProfileRow("REGEX_EXPRESSION")
-                Dim Expr As New Regex(MatchCodepage)
+                Dim RegexExpression = UserProfileRow("REGEX_EXPRESSION")
+                Dim Expr As New Regex(RegexExpression)
                 Dim Match As Match = Expr.Match(CLIPBOARD_TEXT)
 
                 If Match.Success Then
