@@ -16,11 +16,11 @@ Module Dialogs
         File.WriteAllText(Path.Combine(Opener, "xdg-open"), "#!/bin/sh" & vbLf & "echo ""$1"" >> """ & Path.Combine(Opener, "opened") & """" & vbLf)
         Process.Start("chmod", "+x " & Path.Combine(Opener, "xdg-open")).WaitForExit()
         Environment.SetEnvironmentVariable("PATH", Opener & ":" & Environment.GetEnvironmentVariable("PATH"))
-        _watcher = New Threading.Thread(AddressOf Loop_) With {.IsBackground = True}
+        _watcher = New Threading.Thread(AddressOf AnswerMessageBoxes) With {.IsBackground = True}
         _watcher.Start()
     End Sub
 
-    Private Sub Loop_()
+    Private Sub AnswerMessageBoxes()
         Do
             Threading.Thread.Sleep(100)
             Try
